@@ -1,0 +1,11 @@
+using System.Collections.Generic;
+using System.Xml.Serialization;
+
+namespace CYDEVIK {
+	/// <summary>
+	/// Concrete list type so XmlSerializer can serialize the collection.
+	/// </summary>
+	public class SpectrumCollection : List<Spectrum> {
+
+	}
+}
