@@ -10,7 +10,7 @@ namespace Chart
     /// Text box for decimal numbers. Value is clamped to Minimum..Maximum, and every set raises
     /// ValueChanged.
     /// </summary>
-    class NumericTextBox : TextBox
+    public class NumericTextBox : TextBox
     {
         const ushort MAX_DIGIT_LENGTH = 28;
 
@@ -43,6 +43,11 @@ namespace Chart
                 if (value < Value) Value = value;
             }
         }
+        /// <summary>
+        /// Whether a point and a minus may be typed; both are allowed by default.
+        /// </summary>
+        public bool AllowDecimal { get; set; } = true;
+        public bool AllowNegative { get; set; } = true;
         private decimal _value;
         public virtual decimal Value
         {
@@ -122,7 +127,7 @@ namespace Chart
             // sign and the point.
             if (!IsAcceptableLength()) { e.Handled = true; return; } // 桁数が28を超える
             if ('0' <= c && c <= '9') return;
-            if (c == '-')
+            if (c == '-' && AllowNegative)
             {
                 // Minus is accepted on empty text, or at position 0 when it replaces a selection
                 // or no minus is present yet.
@@ -131,7 +136,7 @@ namespace Chart
                     || (this.SelectionStart == 0 && (0 < this.SelectionLength || (this.SelectionLength == 0 && !Text.Contains('-')))))
                     return;
             }
-            if (c == '.')
+            if (c == '.' && AllowDecimal)
             {
                 // Only one decimal point is allowed.
                 if (Text == null || Text.IndexOf('.') < 0) return;

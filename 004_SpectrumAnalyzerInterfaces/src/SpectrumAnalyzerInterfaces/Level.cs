@@ -1,5 +1,3 @@
-using SAContLib.IF;
-
 namespace SpectrumAnalyzerInterfaces
 {
     static class Level

@@ -1,5 +1,4 @@
 using SIUnit;
-using SIUnit.Bases;
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -818,7 +817,7 @@ namespace SpectrumAnalyzerInterfaces
                 var star = new Hertz(this.ZoneStarHz);
                 var stop = new Hertz(this.ZoneStopHz);
                 // The axis shows the number of points in the window, which includes both ends.
-                var point = (ZoneStopIndex - ZoneStarIndex + 1).ToString(this.formatSweepPoint);
+                var point = (ZoneStopIndex - ZoneStarIndex + 1).ToString(formatSweepPoint);
                 this.DrawHorizontalAxis(g, star, point, stop);
             }
         }
