@@ -33,11 +33,11 @@ public class UnitTests
     {
         var sac = new SpectrumAnalyzerConfiguration();
         using var form = new Form { Controls = { sac } };
-        var cc = new EmcScan.ClassSaParameter { FreqStart = "100", FreqStop = "250", FreqDCcoupl = true, PreAmp = 1, ReferenceLevelDbm = "-10", SweepTimeS = "0.05", TracePoint = "501", RbwAuto = true, SaName = "SA" };
+        var cc = new EmcScan.ClassSaParameter { FreqStart = "100", FreqStop = "250", FreqDCcoupl = true, PreAmp = 1, ReferenceLevelDbm = "-10", SweepTimeS = "50", Rbw = "100", TracePoint = "501", RbwAuto = true, SaName = "SA" };
         cc.DetectorN[1] = 2;
         var p = sac.ZeroGetParameter(cc);
-        Assert.Equal((100e6m, 250e6m, 175e6m, 150e6m, "DC", "1", -10m, 501m, true, 2, "dBm"), (p.FreqSTAR, p.FreqSTOP, p.FreqCENT, p.FreqSPAN, p.COUPLE, p.PREAMP, p.REF, p.PTS, p.AutoRBW, p.DETn[1], p.UNIT));
+        Assert.Equal((100e6m, 250e6m, 175e6m, 150e6m, "DC", "1", -10m, 0.05m, 100e3m, 501m, true, 2, "dBm"), (p.FreqSTAR, p.FreqSTOP, p.FreqCENT, p.FreqSPAN, p.COUPLE, p.PREAMP, p.REF, p.SWT, p.RBW, p.PTS, p.AutoRBW, p.DETn[1], p.UNIT));
         var back = sac.ZeroSetParameter(p, new EmcScan.ClassSaParameter());
-        Assert.Equal(("100", "250", true, 1, "-10", "0.05", "501", true, 2, "SA"), (back.FreqStart, back.FreqStop, back.FreqDCcoupl, back.PreAmp, back.ReferenceLevelDbm, back.SweepTimeS, back.TracePoint, back.RbwAuto, back.DetectorN[1], back.SaName));
+        Assert.Equal(("100", "250", true, 1, "-10", 50m, 100m, "501", true, 2, "SA"), (back.FreqStart, back.FreqStop, back.FreqDCcoupl, back.PreAmp, back.ReferenceLevelDbm, decimal.Parse(back.SweepTimeS), decimal.Parse(back.Rbw), back.TracePoint, back.RbwAuto, back.DetectorN[1], back.SaName));
     }
 }

@@ -220,9 +220,9 @@ namespace SpectrumAnalyzerInterfaces
             value.PREAMP = cc.PreAmp.ToString();
             value.REF = Convert.ToDecimal(cc.ReferenceLevelDbm);
             value.ATT = Convert.ToDecimal(cc.AttDb);
-            value.SWT = Convert.ToDecimal(cc.SweepTimeS);
-            value.RBW = Convert.ToDecimal(cc.Rbw);
-            value.VBW = Convert.ToDecimal(cc.Vbw);
+            value.SWT = Convert.ToDecimal(cc.SweepTimeS) / 1000;  // ms to s
+            value.RBW = Convert.ToDecimal(cc.Rbw) * 1000;  // kHz to Hz
+            value.VBW = Convert.ToDecimal(cc.Vbw) * 1000;
             value.CNT = Convert.ToDecimal(cc.SweepCount);
             value.PTS = Convert.ToDecimal(cc.TracePoint);
             value.AutoATT = cc.AttAuto;
@@ -285,9 +285,9 @@ namespace SpectrumAnalyzerInterfaces
             cp.ReferenceLevelDbm = value.REF.ToString();
             cp.ReferenceLevelDbm = value.REF.ToString();
             cp.AttDb = value.ATT.ToString();
-            cp.SweepTimeS = value.SWT.ToString();
-            cp.Rbw = value.RBW.ToString();
-            cp.Vbw = value.VBW.ToString();
+            cp.SweepTimeS = (value.SWT * 1000).ToString();
+            cp.Rbw = (value.RBW / 1000).ToString();
+            cp.Vbw = (value.VBW / 1000).ToString();
             cp.SweepCount = value.CNT.ToString();
             cp.TracePoint = value.PTS.ToString();
             cp.AttAuto = value.AutoATT;
