@@ -583,7 +583,9 @@ namespace CYDEVIK
             }
 
             var check = this.tsbMaximum.Checked;
-            this.ctag.Visible = this.ts.Visible = this.ms.Visible = !check;
+            this.ctag.Visible = this.ms.Visible = !check;
+            // The measure toolbar comes back only outside viewer mode.
+            this.ts.Visible = !check && !this.isViewer;
 
             // Closing the old trace window puts the trace graph back into its panel before a new
             // window is created.
@@ -867,6 +869,9 @@ namespace CYDEVIK
             this.toolStripComboBox1.Enabled = !underTest;
             if (underTest)
             {
+                // The view is selected first: Mono shows no page when the selected one is removed,
+                // and after an insert it shows the view under the new tab's header.
+                this.tabControl.SelectedTab = this.viewTab;
                 if (this.tabControl.TabPages.Contains(this.settingTab))
                     this.tabControl.TabPages.Remove(this.settingTab);
             }
@@ -874,6 +879,7 @@ namespace CYDEVIK
             {
                 if (!this.tabControl.TabPages.Contains(this.settingTab))
                     this.tabControl.TabPages.Insert(0, this.settingTab);
+                this.tabControl.SelectedTab = this.viewTab;
 
             }
         }

@@ -6,6 +6,9 @@ using System.Threading;
 using System.Windows.Forms;
 using Xunit;
 
+// Windows Forms under Mono hangs when controls are made on several threads at once.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace CYDEVIK.Tests
 {
     public class StartTests
@@ -14,7 +17,7 @@ namespace CYDEVIK.Tests
         /// Runs Program.Main on a UI thread; look sees the main window once it is shown, then it is
         /// closed as a user closes it.
         /// </summary>
-        static void RunMain(Action<FormMain> look)
+        internal static void RunMain(Action<FormMain> look)
         {
             Exception error = null;
             var thread = new Thread(() =>

@@ -186,6 +186,10 @@ namespace SpectrumAnalyzerInterfaces
 
         private void PreviewFreqChange(object sender, EventArgs e)
         {
+            // Mono validates every box of a closing form, hidden ones too, which rewrites their
+            // values; only a box of the shown panel is a user edit.
+            if (!Visible) { return; }
+
             decimal star;
             decimal stop;
             

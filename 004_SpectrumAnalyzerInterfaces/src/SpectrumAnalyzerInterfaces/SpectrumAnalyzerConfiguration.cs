@@ -477,6 +477,9 @@ namespace SpectrumAnalyzerInterfaces
                     AutoScrollPosition = new System.Drawing.Point(0, 0);
                 }
             };
+            // Only a model the user chooses tells the owner that its result no longer holds; a
+            // selection made by code (start, file open) does not.
+            this.cmbInstrument.SelectionChangeCommitted += delegate { SaChangeEvent?.Invoke(this); };
 
             chkCenterSpan.CheckedChanged += delegate
             {
