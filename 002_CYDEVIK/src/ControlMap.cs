@@ -950,12 +950,11 @@ namespace CYDEVIK
 		{
 			this.tsmCopyToClipboad.Click += (sender, e) =>
 			{
-				using (Image img = this.getControlImage(this.contextMenuStrip1.SourceControl))
+				// Not disposed: Mono's clipboard reads the image only when another program pastes.
+				Image img = this.getControlImage(this.contextMenuStrip1.SourceControl);
+				if (img != null)
 				{
-					if (img != null)
-					{
-						Clipboard.SetImage(img);
-					}
+					Clipboard.SetImage(img);
 				}
 			};
 

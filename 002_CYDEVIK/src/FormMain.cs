@@ -458,10 +458,8 @@ namespace CYDEVIK
         #region image event
         private void tmsCopyToClipboad_Click(Object sender, EventArgs e)
         {
-            using (var image = this.getControlImage(this.cmsImage.SourceControl))
-            {
-                Clipboard.SetImage(image);
-            }
+            // Not disposed: Mono's clipboard reads the image only when another program pastes.
+            Clipboard.SetImage(this.getControlImage(this.cmsImage.SourceControl));
         }
         private void tmsSaveAsImage_Click(Object sender, EventArgs e)
         {
@@ -937,9 +935,9 @@ namespace CYDEVIK
                         }
                     }
                     writer.WriteLine(line);
-                    // Frequency step is the span divided by the point count, e.g. 0 to 1000 Hz
-                    // with 10 points gives 100 Hz steps starting at the start frequency.
-                    var df = (this.data.Inst.FreqSTOP - this.data.Inst.FreqSTAR) / this.data.Inst.PTS;
+                    // Frequency step is the span divided by one less than the point count, e.g. 0 to 1000 Hz
+                    // with 11 points gives 100 Hz steps from the start to the stop frequency.
+                    var df = (this.data.Inst.FreqSTOP - this.data.Inst.FreqSTAR) / (this.data.Inst.PTS - 1);
                     for (Int32 idx = 0; idx < this.data.Inst.PTS; idx++)
                     {
                         line = (this.data.Inst.FreqSTAR + (df * idx)).ToString("F") + ",";

@@ -52,11 +52,14 @@ Public Class ControlSaCondition
 
     ''' <summary>
     ''' Set shows the parameter and keeps it. Get reads the panel back into it and returns it; an
-    ''' invalid value shows a message and leaves FreqStart empty ("no valid condition").
+    ''' invalid value shows a message and returns a copy with FreqStart empty ("no valid
+    ''' condition"), leaving the kept parameter as it was.
     ''' </summary>
     Public Property SaCond As ClassSaParameter
         Get
-            If SaParameter IsNot Nothing AndAlso SaDefine IsNot Nothing Then GetCond(True)
+            If SaParameter IsNot Nothing AndAlso SaDefine IsNot Nothing AndAlso Not GetCond(True) Then
+                Return New ClassSaParameter(SaParameter) With {.FreqStart = ""}
+            End If
             Return SaParameter
         End Get
         Set(value As ClassSaParameter)
@@ -163,7 +166,6 @@ Public Class ControlSaCondition
             bad = "Points"
         End If
         If strict AndAlso bad IsNot Nothing Then
-            p.FreqStart = ""
             MsgBox(String.Format(My.Resources.Message.ConditionInvalid, bad), MsgBoxStyle.OkOnly, "SA Condition")
             Return False
         End If

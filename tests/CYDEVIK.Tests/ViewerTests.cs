@@ -134,7 +134,8 @@ namespace CYDEVIK.Tests
             });
             var lines = File.ReadAllLines(csv);
             Assert.Equal(("The Spectrum at Position (1 2) Top", "Freq,Trace#1,Trace#2,", 104), (lines[0], lines[2], lines.Length));
-            Assert.EndsWith($",{Peak("Top", 1, 2, 1):F},{Peak("Top", 1, 2, 2):F},", lines[3 + 80]);
+            // Point 80 of 101 over 100-200 MHz lies at 180 MHz, as the trace graph places it.
+            Assert.Equal($"{180e6m:F},{Peak("Top", 1, 2, 1):F},{Peak("Top", 1, 2, 2):F},", lines[3 + 80]);
         }
 
         [Fact]

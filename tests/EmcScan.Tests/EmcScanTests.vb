@@ -94,6 +94,8 @@ Public Class ModelTests
                 End Sub)
         Assert.Equal("", c.SaCond.FreqStart)
         Assert.Equal("SA Condition", caption)
+        ' The refusal leaves the kept condition, which closing saves, as it was.
+        Assert.Equal({"100", "500"}, {c.SaCond2.FreqStart, c.SaCond2.FreqStop})
     End Sub
 End Class
 
