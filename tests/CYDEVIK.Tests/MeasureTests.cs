@@ -9,6 +9,7 @@ using System.Windows.Forms;
 using CYDEVIK.Properties;
 using EmcScan;
 using Xunit;
+using static CYDEVIK.Tests.StartTests;
 
 namespace CYDEVIK.Tests
 {
@@ -31,10 +32,6 @@ namespace CYDEVIK.Tests
             standIn?.Kill();
             Directory.Delete(dir, true);
         }
-
-        static object F(object o, string name) => o.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(o);
-
-        static object Call(object o, string name, params object[] args) => o.GetType().GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(o, args);
 
         static T P<T>(ControlSaCondition c, string name) => (T)c.GetType().GetProperty(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(c);
 

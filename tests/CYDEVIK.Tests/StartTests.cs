@@ -2,6 +2,7 @@ using System;
 using System.Drawing;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using Xunit;
@@ -13,6 +14,11 @@ namespace CYDEVIK.Tests
 {
     public class StartTests
     {
+        /// <summary>A private field or method of the program's objects, as the tests reach them.</summary>
+        internal static object F(object o, string name) => o.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(o);
+
+        internal static object Call(object o, string name, params object[] args) => o.GetType().GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(o, args);
+
         /// <summary>
         /// Runs Program.Main on a UI thread; look sees the main window once it is shown, then it is
         /// closed as a user closes it.

@@ -8,6 +8,7 @@ using System.Windows.Forms;
 using SpectrumAnalyzerInterfaces;
 using TouchSupportControl;
 using Xunit;
+using static CYDEVIK.Tests.StartTests;
 
 namespace CYDEVIK.Tests
 {
@@ -41,10 +42,6 @@ namespace CYDEVIK.Tests
 
         /// <summary>Peak of a cell: columns 10 dB apart at sweep points 20, 50, 80 over a -90 floor.</summary>
         static double Peak(string layer, uint row, uint col, uint trace) => -60 + 10 * col + row - 5 * trace - (layer == "Top" ? 0 : 20);
-
-        static object F(object o, string name) => o.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(o);
-
-        static object Call(object o, string name, params object[] args) => o.GetType().GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(o, args);
 
         static double?[,] Map(FormMain form) => (double?[,])F(F(form, "cmap"), "_map");
 
