@@ -179,7 +179,7 @@ Public Class ClassControlSA
         If LiveMode = True Then
             Try
                 log.Write("★　ClassControlSA.Open", Logging.Level.Errs)
-                Open_(newAddr, saDefine.TermChar)                  'ClassDriverBase.Open
+                Open_(newAddr, If(IsNothing(saDefine), "", saDefine.TermChar))                  'ClassDriverBase.Open
                 TimeOut = 10000
                 Debug.Print(TimeOut.ToString)
             Catch ex As Exception
@@ -245,17 +245,18 @@ Public Class ClassControlSA
         log.Write("CLOSE", Logging.Level.Msg)
         ' With no definition loaded, Close returns without closing.
         If IsNothing(SaDef) Then Exit Sub
-        ' Order is continuous sweep, then local, then close. If either command throws, Close_ is
-        ' skipped and the error propagates.
+        ' Order is continuous sweep, then local, then close. If either command throws, the error
+        ' propagates after Close_ has still closed the session.
         Try
             ExecCommand(SaDef.SWPCONT)
             ExecCommand(SaDef.GOTOLOCAL)
-            Close_()
 
         Catch ex As Exception
             log.LogError("ClassControlSa.Close", ex)
             LastErr = "Close." & ex.Message
             Throw
+        Finally
+            Close_()
         End Try
     End Sub
 
@@ -420,8 +421,8 @@ Public Class ClassControlSA
     ''' next check, and makes ExecCommand skip commands until Sweep resets it.
     ''' </summary>
     Public Sub AbortSA()    'JwAgent.Abort(sa)から
-        AbortSA_ = True    'JwAgent.Abort(sa)から
         ExecCommand(SaDef.TRIGABORT)
+        AbortSA_ = True    'JwAgent.Abort(sa)から
     End Sub
 
     Private _correctData() As Double = Nothing
@@ -1245,11 +1246,11 @@ Public Class ClassControlSA
                 log.Write("#1635 GetTrace Command is (" & mults.ToString & ")", Logging.Level.Msg)
 
                 ExecCommand(mults)
-                ReDim Trace(traceData.Length)
+                ReDim Trace(traceData.Length - 1)
                 Array.Copy(traceData, Trace, traceData.Length)
             Else
                 Dim tp = CInt(saParameter.TracePoint)
-                ReDim Trace(tp)
+                ReDim Trace(tp - 1)
 
                 Dim r As Random = New Random()
                 For i = 0 To tp - 1
@@ -2198,8 +2199,8 @@ Public Class ClassControlSA
                 End If
             Else
                 AttDb = CDbl(saParameter.AttDb)
-                RbwkHz = CDbl(saParameter.Rbw) * 1000
-                VbwkHz = CDbl(saParameter.Vbw) * 1000
+                RbwkHz = CDbl(saParameter.Rbw)
+                VbwkHz = CDbl(saParameter.Vbw)
                 SweepTms = CDbl(saParameter.SweepTimeS)
                 If saDefine.Points2 Is Nothing OrElse saDefine.Points2.Length = 0 Then
                     TPoints = CInt(saParameter.TracePoint)

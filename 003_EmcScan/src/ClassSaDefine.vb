@@ -247,6 +247,7 @@ Public Class ClassSaDefine
             Obj = Nothing
             S.Close()
         Catch ex As Exception
+            If S IsNot Nothing Then S.Close()
             Readtext(DefFile)
         End Try
     End Sub

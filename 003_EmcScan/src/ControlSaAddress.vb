@@ -3,8 +3,8 @@ Public Class ControlSaAddress
     Private SaParameter As ClassSaParameter
     Private Sub ControlSaAddress_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' All three group boxes start hidden, and checking this button raises the handler that
-        ' shows the GPIB box.
-        RbGpib.Checked = True
+        ' shows the GPIB box. A LAN or USB condition set before the first showing stays.
+        If Not RbLan.Checked AndAlso Not RbUSB.Checked Then RbGpib.Checked = True
     End Sub
     ''' <summary>
     ''' RendalorSa : ClassSaParameter

@@ -15,8 +15,13 @@ Public Class DriverBase
     Private Shared _visaDefaultRm As ResourceManager = Nothing
 #End Region
 
+    Private Shared _threadExceptionHandled As Boolean = False
+
     Public Sub New()
-        ' Each instance adds its own handler, and each handler writes through DbLog_.
+        ' Only the first instance adds the handler, which writes through its DbLog_; every Logging
+        ' writes to the same file.
+        If _threadExceptionHandled Then Return
+        _threadExceptionHandled = True
         AddHandler System.Windows.Forms.Application.ThreadException, AddressOf Application_ThreadException
     End Sub
 
@@ -177,7 +182,7 @@ Public Class DriverBase
                 readString = readString.Replace(ControlChars.Cr, " "c)
                 readString = readString.TrimEnd()
                 ' Only a leading double quote is removed, so a reply of "ABC" comes back as ABC".
-                If readString.First() = """"c Then readString = Mid(readString, 2)
+                If readString <> "" AndAlso readString.First() = """"c Then readString = Mid(readString, 2)
             Catch ex As Exception
                 Throw
             End Try
@@ -259,8 +264,8 @@ Public Class DriverBase
             Write(queryCmd)
             Read(queryData)
             ' Drops one trailing character whose code is below 16. CR and LF were already turned
-            ' into spaces and trimmed by Read.
-            If Asc(Right(queryData, 1)) < 16 Then queryData = Left(queryData, Len(queryData) - 1)
+            ' into spaces and trimmed by Read. An empty reply stays empty.
+            If queryData <> "" AndAlso Asc(Right(queryData, 1)) < 16 Then queryData = Left(queryData, Len(queryData) - 1)
         Catch ex As Exception
             Throw
         End Try
@@ -332,6 +337,7 @@ Public Class Logging
         End If
 
         LogFolderName = LogFolderName & "\Log\"
+        IO.Directory.CreateDirectory(LogFolderName)
         ' The file name is fixed when the instance is built, in the form yyyyMMdd.log. A later
         ' instance sets the name again.
         LogFileName = LogFolderName & Format(Now, "yyyyMMdd") & ".log"

@@ -195,7 +195,12 @@ Partial Friend Class FormSaContLib
 
     Private Sub BtnSetTimeOut_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSetTimeOut.Click
         ' CInt rounds, so "1500.4" gives 1500.
-        ContSA.TimeOut = CInt(tbTimeOut.Text)
+        Try
+            ContSA.TimeOut = CInt(tbTimeOut.Text)
+        Catch ex As Exception
+            tbMsg.AppendText("TimeOut Error !" & ControlChars.CrLf)
+            tbMsg.AppendText(ex.Message & ControlChars.CrLf)
+        End Try
     End Sub
 
     Private Sub BtnTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnTest.Click
@@ -209,7 +214,8 @@ Partial Friend Class FormSaContLib
             IO.File.WriteAllLines("Temp.csv", Data2, System.Text.Encoding.Default)
 
         Catch ex As Exception
-
+            tbMsg.AppendText("Test Error !" & ControlChars.CrLf)
+            tbMsg.AppendText(ex.Message & ControlChars.CrLf)
         End Try
 
 

@@ -68,6 +68,17 @@ public class Chart2DTests
     }
 
     [Fact]
+    public void ContourLeavesNullCellsTransparent()
+    {
+        var values = new double?[,] { { 100, null }, { 0, null } };
+        using (var img = (Bitmap)Chart2D.Create(Scale(), ChartType.Contour, 30, 30, values))
+        {
+            Assert.Equal(255, img.GetPixel(0, 0).A);
+            Assert.Equal(0, img.GetPixel(15, 29).A);
+        }
+    }
+
+    [Fact]
     public void CreateRefusesAnOutOfRangeSizeOrMissingInput()
     {
         var values = new int?[1, 1];

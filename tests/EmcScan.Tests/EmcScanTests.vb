@@ -99,6 +99,35 @@ Public Class ModelTests
     End Sub
 End Class
 
+Public Class PanelAndLogTests
+    Public Sub New()
+        Init()
+    End Sub
+
+    <Fact>
+    Public Sub AddressPanelKeepsAConditionSetBeforeItIsShown()
+        Dim c As New ControlSaAddress With {.SaDef = SaContUtil.SaDefineArray(0)}
+        c.SaCond = New ClassSaParameter With {.InterfaceType = "LAN", .Addr = "127.0.0.1,5025", .TermChar = "\n"}
+        Using f As New Form
+            f.Controls.Add(c)
+            f.Show()
+            Application.DoEvents()
+            Assert.Equal({"LAN", "127.0.0.1,5025"}, {c.SaCond.InterfaceType, c.SaCond.Addr})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LogCreatesItsFolder()
+        Dim l As New Logging With {.LogLevel = 3}
+        Dim name = CStr(GetType(Logging).GetField("LogFileName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing))
+        Dim logDir = name.Substring(0, name.LastIndexOf("\"c))
+        If Directory.Exists(logDir) Then Directory.Delete(logDir, True)
+        l = New Logging()
+        l.Write("test", Logging.Level.Errs)
+        Assert.True(File.Exists(name))
+    End Sub
+End Class
+
 ''' <summary>The analyzer stand-in on a free local port.</summary>
 Public Class StandIn
     Implements IDisposable
@@ -251,6 +280,9 @@ Public Class WindowTests
     <Fact>
     Public Sub TimeOutCloseAndChange()
         Open()
+        f.tbTimeOut.Text = ""
+        f.BtnSetTimeOut.PerformClick()
+        Assert.StartsWith("TimeOut Error !|", LastLines(2))
         f.tbTimeOut.Text = "7000"
         f.BtnSetTimeOut.PerformClick()
         Assert.Equal(7000, sa.TimeOut)
@@ -265,6 +297,28 @@ Public Class WindowTests
                 End Sub)
         f.BtnChange.PerformClick()
         Assert.True(shown)
+    End Sub
+
+    <Fact>
+    Public Sub AbortSendsTheTriggerAbortThenSkipsCommands()
+        Open()
+        sa.SaDef.TRIGABORT = "WRI :BOGUS"
+        sa.AbortSA()
+        Assert.StartsWith("-113", sa.QueryStr(":SYST:ERR?"))
+        sa.ExecCommand("WRI :BOGUS")
+        Assert.StartsWith("0,", sa.QueryStr(":SYST:ERR?"))
+        sa.SaDef.TRIGABORT = Nothing
+        sa.Sweep()
+    End Sub
+
+    <Fact>
+    Public Sub OpenWithoutDefinitionAndQueryInSimulation()
+        Dim s As New ClassControlSA()
+        s.ZeroOpen("TCPIP0::127.0.0.1::" & port & "::SOCKET")
+        Assert.True(s.IsOpen)
+        s.Close_()
+        s.LiveMode = False
+        Assert.Equal("", s.QueryStr("*IDN?"))
     End Sub
 
     <Fact>
@@ -294,7 +348,7 @@ Public Class WindowTests
         Dim raw = sa.QueryStr(":TRAC:DATA? TRACE1").Split(","c).Select(Function(s) CDbl(s)).ToArray()
         Dim lv() As Double = Nothing
         sa.GetTrace(lv)
-        Assert.Equal(raw, lv.Take(raw.Length))
+        Assert.Equal(raw, lv)
         sa.SaCond.TracePoint = "3000"
         Dim txt As String = Nothing
         sa.GetTrace(txt)

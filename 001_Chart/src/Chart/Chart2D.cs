@@ -48,8 +48,9 @@ namespace Chart
             int sh = values?.GetLength(1) ?? 0;
             // Scale from output pixel to source index. For example, 10 source columns over 100
             // pixels gives 9/99 per pixel, so pixel 99 maps to column 9.
-            double wf = ((double)sw2 - 1) / (width - 1);
-            double hf = ((double)sh - 1) / (height - 1);
+            // A single pixel column or row maps to source index 0.
+            double wf = width > 1 ? ((double)sw2 - 1) / (width - 1) : 0;
+            double hf = height > 1 ? ((double)sh - 1) / (height - 1) : 0;
 
             // Null cells become fully transparent white.
             Color transparentColor = Color.FromArgb(0, 255, 255, 255);
@@ -134,8 +135,8 @@ namespace Chart
             // (2) Resample values to width x height.
             int sw = dblmap.GetLength(0);
             int sh = dblmap.GetLength(1);
-            double wf = (double)(sw - 1) / (width - 1);
-            double hf = (double)(sh - 1) / (height - 1);
+            double wf = width > 1 ? (double)(sw - 1) / (width - 1) : 0;
+            double hf = height > 1 ? (double)(sh - 1) / (height - 1) : 0;
 
             Func<double, byte> trimByte = (x) => (byte)Math.Min(Math.Max(0, Math.Round(x)), 0xFF);
             Func<double, double> weightFunc = (d) =>
@@ -190,8 +191,8 @@ namespace Chart
                     xBufA[iy * width + x] = aSum;
                 }
             });
-            Bitmap img = new Bitmap(width, height, PixelFormat.Format32bppRgb);
-            BitmapData dstData = img.LockBits(new Rectangle(Point.Empty, img.Size), ImageLockMode.WriteOnly, PixelFormat.Format32bppRgb);
+            Bitmap img = new Bitmap(width, height, PixelFormat.Format32bppArgb);
+            BitmapData dstData = img.LockBits(new Rectangle(Point.Empty, img.Size), ImageLockMode.WriteOnly, PixelFormat.Format32bppArgb);
             var buffer = new byte[dstData.Stride * img.Height];
             Marshal.Copy(dstData.Scan0, buffer, 0, buffer.Length);
             // Each iteration writes only row iy of the buffer.
@@ -212,8 +213,8 @@ namespace Chart
                             aSum += weight * xBufA[resampleY * width + x];
                         }
                     }
-                    // Pixels whose interpolated alpha is below 128 are left as they were copied
-                    // from the bitmap.
+                    // Pixels whose interpolated alpha is below 128 are left transparent, as they
+                    // were copied from the new bitmap.
                     if (aSum >= 0x80)
                     {
                         Color c = scale.GetColor(zSum);

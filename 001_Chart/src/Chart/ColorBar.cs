@@ -87,6 +87,7 @@ namespace Chart
                 cb.Positions[i] = (float)i / (cb.Positions.Length - 1);
             brush.InterpolationColors = cb;
             g.FillRectangle(brush, ClientRectangle);
+            brush.Dispose();
         }
         protected virtual void PaintBlock(Graphics g)
         {

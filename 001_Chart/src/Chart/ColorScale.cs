@@ -149,6 +149,7 @@ namespace Chart
                 sf.Alignment = StringAlignment.Far;
                 sf.LineAlignment = StringAlignment.Center;
                 e.Graphics.DrawString(text, Font, Brushes.Black, Width, y0 + pitchf * i, sf);
+                sf.Dispose();
             }
             if (DesignMode) ControlPaint.DrawBorder(e.Graphics, ClientRectangle, SystemColors.InactiveBorder, ButtonBorderStyle.Dashed);
         }

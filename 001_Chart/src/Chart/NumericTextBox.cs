@@ -123,8 +123,8 @@ namespace Chart
             base.OnKeyPress(e);
             char c = e.KeyChar;
             if (c == '\b') return; // 値：8 Backspaceキー
-            // Characters are refused once the text holds more than 28 digits, not counting the
-            // sign and the point.
+            // Characters are refused once the text holds 28 digits, not counting the sign and the
+            // point.
             if (!IsAcceptableLength()) { e.Handled = true; return; } // 桁数が28を超える
             if ('0' <= c && c <= '9') return;
             if (c == '-' && AllowNegative)
@@ -160,7 +160,7 @@ namespace Chart
             var count = Text.Length;
             if (Text.Contains('-')) count--;
             if (Text.Contains('.')) count--;
-            return count <= MAX_DIGIT_LENGTH;
+            return count < MAX_DIGIT_LENGTH;
         }
 
         /// <summary>
