@@ -1,4 +1,5 @@
 using System;
+using System.Drawing;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -24,6 +25,7 @@ public class GraphTests
     {
         public void Zoom(ulong d) => OnGestureZoom(new GestureEventArgs(d));
         public void End() => OnGestureEnd(new GestureEventArgs(0));
+        public void Draw(Graphics g, Size s) => DrawTrace(g, s);
     }
 
     [Fact]
@@ -59,6 +61,18 @@ public class GraphTests
         var overlay = g.Controls.OfType<PictureBox>().Single();
         typeof(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(overlay, new object[] { EventArgs.Empty });
         Assert.Equal((0, 10, -20m, 10m), (seen.StartSweepPoint, seen.StopSweepPoint, g.Ref, g.Div));
+    }
+
+    [Fact]
+    public void OnePointWindowDrawsItsMarkerAtTheLeftEdge()
+    {
+        var g = new Graph { Param = P(0, 1000, 11), Size = new Size(300, 200) };
+        g.Add("PK", "WRIT", new double[] { -90, -90, -90, -90, -90, -60, -90, -90, -90, -90, -90 });
+        g.SetFreqAxis(5, 5);
+        using var bmp = new Bitmap(300, 200);
+        using (var gr = Graphics.FromImage(bmp)) g.Draw(gr, bmp.Size);
+        int yellow = Enumerable.Range(0, bmp.Height).Count(y => bmp.GetPixel(2, y).ToArgb() == Color.Yellow.ToArgb());
+        Assert.InRange(yellow, 4, 20);
     }
 
     [Fact]

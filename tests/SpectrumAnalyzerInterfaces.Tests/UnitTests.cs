@@ -39,5 +39,8 @@ public class UnitTests
         Assert.Equal((100e6m, 250e6m, 175e6m, 150e6m, "DC", "1", -10m, 0.05m, 100e3m, 501m, true, 2, "dBm"), (p.FreqSTAR, p.FreqSTOP, p.FreqCENT, p.FreqSPAN, p.COUPLE, p.PREAMP, p.REF, p.SWT, p.RBW, p.PTS, p.AutoRBW, p.DETn[1], p.UNIT));
         var back = sac.ZeroSetParameter(p, new EmcScan.ClassSaParameter());
         Assert.Equal(("100", "250", true, 1, "-10", 50m, 100m, "501", true, 2, "SA"), (back.FreqStart, back.FreqStop, back.FreqDCcoupl, back.PreAmp, back.ReferenceLevelDbm, decimal.Parse(back.SweepTimeS), decimal.Parse(back.Rbw), back.TracePoint, back.RbwAuto, back.DetectorN[1], back.SaName));
+        sac.SetParameter(p);
+        var shown = sac.GetParameter();
+        Assert.Equal((100e6m, 250e6m), (shown.FreqSTAR, shown.FreqSTOP));
     }
 }

@@ -93,7 +93,9 @@ namespace SpectrumAnalyzerInterfaces
 
             if (0 < n)
             {
+                Control last = cc[n - 1];
                 cc.RemoveAt(n - 1);
+                last.Dispose();
             }
         }
 

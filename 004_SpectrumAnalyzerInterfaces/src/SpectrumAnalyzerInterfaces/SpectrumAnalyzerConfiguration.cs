@@ -416,10 +416,9 @@ namespace SpectrumAnalyzerInterfaces
 
             // Set first so the two lines below read the new mode.
             chkCenterSpan.Checked = value.IsCenterSpan;
-            // The value's frequencies are taken as MHz and scaled to Hz for the boxes. For
-            // example, 30 gives 30,000,000.
-            txtFreq1.Value = (chkCenterSpan.Checked ? value.FreqCENT : value.FreqSTAR) * 1000 * 1000;
-            txtFreq2.Value = (chkCenterSpan.Checked ? value.FreqSPAN : value.FreqSTOP) * 1000 * 1000;
+            // The value's frequencies are in Hz, as the boxes hold them.
+            txtFreq1.Value = chkCenterSpan.Checked ? value.FreqCENT : value.FreqSTAR;
+            txtFreq2.Value = chkCenterSpan.Checked ? value.FreqSPAN : value.FreqSTOP;
 
             var tmpfreq1 = txtFreq1.Value;
             var tmpfreq2 = txtFreq2.Value;

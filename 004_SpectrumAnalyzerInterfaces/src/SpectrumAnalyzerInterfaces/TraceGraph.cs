@@ -289,6 +289,8 @@ namespace SpectrumAnalyzerInterfaces
 
         protected override void OnGestureBegin(GestureEventArgs e)
         {
+            // Each gesture starts by recording its own first distance.
+            oldDistance = 0;
             base.OnGestureBegin(e);
         }
         /// <summary>
@@ -713,8 +715,13 @@ namespace SpectrumAnalyzerInterfaces
                         pointList.Add(new PointF(azimuthMax, pointList[0].Y));
                     }
 
-                    g.DrawLines(new Pen(TraceColor.Get(traceno)), pointList.ToArray());
+                    using (var pen = new Pen(TraceColor.Get(traceno))) g.DrawLines(pen, pointList.ToArray());
                     float maxx = ((float)(max.Key - zoneStart) / (float)(zoneStop - zoneStart) * azimuthMax);
+                    // A one-point window puts the marker at 0, where its point is drawn.
+                    if (float.IsNaN(maxx))
+                    {
+                        maxx = 0;
+                    }
                     float maxy = (float)this.LevelToY(mdata[max.Key]);
                     decimal maxf = param.FreqSTAR + (param.FreqSTOP - param.FreqSTAR) / (param.PTS - 1) * max.Key;
 
@@ -763,7 +770,7 @@ namespace SpectrumAnalyzerInterfaces
                     // top of it.
                     if (traceno == 0) this.DrawZone(g, s);
 
-                    g.DrawLines(new Pen(TraceColor.Get(traceno)), pointList.ToArray());
+                    using (var pen = new Pen(TraceColor.Get(traceno))) g.DrawLines(pen, pointList.ToArray());
                     float maxx = max.Key * scaleX;
                     float maxy = (float)this.LevelToY(mdata[max.Key]);
                     decimal maxf = param.FreqSTAR + (param.FreqSTOP - param.FreqSTAR) / (param.PTS - 1) * max.Key;
@@ -777,8 +784,8 @@ namespace SpectrumAnalyzerInterfaces
         {
             if (_param != null)
             {
-                var b = new SolidBrush(this.ForeColor);
-                var brush = new SolidBrush(Color.FromArgb(128, ForeColor));
+                using var b = new SolidBrush(this.ForeColor);
+                using var brush = new SolidBrush(Color.FromArgb(128, ForeColor));
                 int width = s.Width - 1;
                 int height = s.Height - 1;
                 Func<decimal, decimal> calc = (i) => width * i / (_param.PTS - 1);
@@ -790,7 +797,7 @@ namespace SpectrumAnalyzerInterfaces
                 Func<decimal, string> tostr = freq => new Hertz(freq).ToString();
                 string star = tostr(ZoneStarHz);
                 string stop = tostr(ZoneStopHz);
-                var font = new Font(Font, FontStyle.Bold);
+                using var font = new Font(Font, FontStyle.Bold);
                 Func<string, SizeF> measure = (text) => g.MeasureString(text, font);
                 var sizestar = measure(star);
                 var sizestop = measure(stop);
@@ -827,12 +834,12 @@ namespace SpectrumAnalyzerInterfaces
             if (this.dragRectangle != Rectangle.Empty)
             {
                 g.DrawRectangle(Pens.DeepSkyBlue, this.dragRectangle);
-                g.FillRectangle(new SolidBrush(Color.FromArgb(64, Color.DeepSkyBlue)), this.dragRectangle);
+                using (var fill = new SolidBrush(Color.FromArgb(64, Color.DeepSkyBlue))) g.FillRectangle(fill, this.dragRectangle);
 
                 // Marks the point where the drag began.
                 var start = this.dragStartPoint;
                 int r = 5;
-                g.FillEllipse(new SolidBrush(Color.DeepSkyBlue), start.X - r, start.Y - r, r * 2, r * 2);
+                g.FillEllipse(Brushes.DeepSkyBlue, start.X - r, start.Y - r, r * 2, r * 2);
             }
         }
 

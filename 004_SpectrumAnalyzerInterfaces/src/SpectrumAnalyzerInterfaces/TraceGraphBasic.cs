@@ -135,7 +135,7 @@ namespace SpectrumAnalyzerInterfaces {
 			items[0,8]=new SIUnit.Hertz((decimal)(p?.RBW??0));
 			items[1,8]=new SIUnit.Hertz((decimal)(p?.VBW??0));
 			var normalFont=this.Font;
-			var boldFont=new Font(normalFont,FontStyle.Bold);
+			using var boldFont=new Font(normalFont,FontStyle.Bold);
 			float x=0,y=0,w=0;
 			var height=normalFont.Height;
 			using(var forecolorBrush=new SolidBrush(this.ForeColor)) {
@@ -243,7 +243,7 @@ namespace SpectrumAnalyzerInterfaces {
 					// maximum; that point gets the marker.
 					if(max.Value<level) max=new KeyValuePair<int,double>(i,level);
 				}
-				g.DrawLines(new Pen(TraceColor.Get(number)),markers.ToArray());
+				using(var pen=new Pen(TraceColor.Get(number))) g.DrawLines(pen,markers.ToArray());
 				//マーカー
 				var x2=(max.Key*unitWidth);
 				var y2=(float)LevelToY(data[max.Key]);
@@ -297,7 +297,7 @@ namespace SpectrumAnalyzerInterfaces {
 			if(items.Length<2)
 				return;
 			var y=this.Height-1;
-			var font=new Font(this.Font,FontStyle.Bold);
+			using var font=new Font(this.Font,FontStyle.Bold);
 			if(y<font.Height*5) return;//ラベルのための縦幅5行分が確保できなければ描画を停止
 			using var brush=new SolidBrush(ForeColor);
 			for(var i=0;i<items.Length;i++) {
