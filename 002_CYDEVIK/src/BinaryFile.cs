@@ -1,4 +1,6 @@
+using System;
 using System.IO;
+using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 namespace CYDEVIK
 {
@@ -9,7 +11,8 @@ namespace CYDEVIK
             T obj = default(T);
             using (var fs = new FileStream(path, FileMode.Open, FileAccess.Read))
             {
-                obj = (T)new BinaryFormatter().Deserialize(fs);
+                // Only T itself is bound; a file naming any other type is refused.
+                obj = (T)new BinaryFormatter { Binder = new TypeBinder(typeof(T)) }.Deserialize(fs);
                 fs.Close();
             }
             return obj;
@@ -21,6 +24,19 @@ namespace CYDEVIK
             {
                 new BinaryFormatter().Serialize(fs, obj);
                 fs.Close();
+            }
+        }
+
+        private sealed class TypeBinder : SerializationBinder
+        {
+            private readonly Type type;
+
+            public TypeBinder(Type type) { this.type = type; }
+
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                if (typeName == type.FullName) return type;
+                throw new SerializationException(typeName);
             }
         }
     }

@@ -48,8 +48,8 @@ namespace CYDEVIK
           e.DrawBackground();
           // The swatch is 10 pixels wide and inset 3 pixels from the item edge; the name starts 13
           // pixels in, right after the swatch.
-          e.Graphics.FillRectangle(new SolidBrush(cl), e.Bounds.X + 3, e.Bounds.Y + 3, 10, e.Bounds.Height - 6);
-          e.Graphics.DrawString(cl.Name, e.Font, new SolidBrush(e.ForeColor), e.Bounds.X + 13, e.Bounds.Y);
+          using (var swatch = new SolidBrush(cl)) e.Graphics.FillRectangle(swatch, e.Bounds.X + 3, e.Bounds.Y + 3, 10, e.Bounds.Height - 6);
+          using (var text = new SolidBrush(e.ForeColor)) e.Graphics.DrawString(cl.Name, e.Font, text, e.Bounds.X + 13, e.Bounds.Y);
           e.DrawFocusRectangle();
         };
       }
@@ -63,7 +63,7 @@ namespace CYDEVIK
       // laid out over that image.
       this.btnImage.Click += (sender, e) =>
       {
-        Util.Show<OpenFileDialog>(this, "JPEG files (*.jpg; *.jpeg)|*.jpg|PNG Files(*.png)|*.png|Bitmap files(*.bmp)|*.bmp", path => this.pictureBox.BackgroundImage = System.Drawing.Image.FromFile(path));
+        Util.Show<OpenFileDialog>(this, "JPEG files (*.jpg; *.jpeg)|*.jpg;*.jpeg|PNG Files(*.png)|*.png|Bitmap files(*.bmp)|*.bmp", path => this.pictureBox.BackgroundImage = System.Drawing.Image.FromFile(path));
       };
     }
     void initializeNumericUpDown()

@@ -57,7 +57,8 @@ namespace CYDEVIK
 		{
 			this.InitializeComponent();
 
-			if (this.DesignMode)
+			// DesignMode is not yet set in a constructor; the usage mode is.
+			if (LicenseManager.UsageMode == LicenseUsageMode.Designtime)
 			{
 				return;
 			}
@@ -497,6 +498,9 @@ namespace CYDEVIK
 		void createChart()
 		{
 			Rectangle? rect = this.getAreaRectangle();
+			// The earlier chart is released before it is replaced.
+			this._chart?.Dispose();
+			this._chart = null;
 
 			try
 			{
@@ -634,8 +638,8 @@ namespace CYDEVIK
 					Color color = (Color)cmb.Items[e.Index];
 
 					e.DrawBackground();
-					e.Graphics.FillRectangle(new SolidBrush(color), e.Bounds.X + 3, e.Bounds.Y + 3, 10, e.Bounds.Height - 6);
-					e.Graphics.DrawString(color.Name, e.Font, new SolidBrush(e.ForeColor), e.Bounds.X + 13, e.Bounds.Y);
+					using (var swatch = new SolidBrush(color)) e.Graphics.FillRectangle(swatch, e.Bounds.X + 3, e.Bounds.Y + 3, 10, e.Bounds.Height - 6);
+					using (var text = new SolidBrush(e.ForeColor)) e.Graphics.DrawString(color.Name, e.Font, text, e.Bounds.X + 13, e.Bounds.Y);
 					e.DrawFocusRectangle();
 				};
 
@@ -1132,16 +1136,18 @@ namespace CYDEVIK
 				{
 					if (this.CurrentMapType == 1)
 					{
-						draw(Chart2D.CreateBlock<double>(this.ChartScale, width, height, this._map));
+						using (var chart = Chart2D.CreateBlock<double>(this.ChartScale, width, height, this._map)) draw(chart);
 					}
 					else if (this.CurrentMapType == 0)
 					{
-						this._chart = Chart2D.CreateContour<double>(this.ChartScale, width, height, this._map);
+						// A chart of the image's size of its own, so the one on screen stays.
+						using (var chart = Chart2D.CreateContour<double>(this.ChartScale, width, height, this._map))
+						{
+							// 等高線を描く場合は色を透明にしておく
+							(chart as Bitmap).MakeTransparent(Color.Empty);
 
-						// 等高線を描く場合は色を透明にしておく
-						(this._chart as Bitmap).MakeTransparent(Color.Empty);
-
-						g.DrawImage(this._chart, rect);
+							draw(chart);
+						}
 					}
 				}
 

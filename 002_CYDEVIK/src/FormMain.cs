@@ -396,14 +396,18 @@ namespace CYDEVIK
 
                 this.ctag.SetTag(config.Tag);
                 this.carea.SetArea(config.Area);
-                this.cinst.SetInstrumentName(config.Inst.Model);
-                this.cinst.SetAddress(config.Inst.Address);
-                SaContCond.SaCond = cinst.ZeroSetParameter(config.Inst, SaContCond.SaCond);
-                this.numTimeout.Value = config.Inst.Timeout;
-                this.ctrace.Param = config.Inst;
-                this.cmap.initCombo2(SaContCond.SaDef.Trcch);
+                // A file saved before any measurement has no instrument block.
+                if (config.Inst != null)
+                {
+                    this.cinst.SetInstrumentName(config.Inst.Model);
+                    this.cinst.SetAddress(config.Inst.Address);
+                    SaContCond.SaCond = cinst.ZeroSetParameter(config.Inst, SaContCond.SaCond);
+                    this.numTimeout.Value = config.Inst.Timeout;
+                    this.ctrace.Param = config.Inst;
+                    this.cmap.initCombo2(SaContCond.SaDef.Trcch);
+                }
                 this.cmap.SetArea(config.Area);
-                this.cmap.SetScale(config.Inst.REF);
+                if (config.Inst != null) this.cmap.SetScale(config.Inst.REF);
                 this.tabControl.SelectedTab = this.viewTab;
             });
         }

@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Linq;
 using System.Xml.Serialization;
 
@@ -98,9 +99,9 @@ namespace CYDEVIK {
 				throw new ArgumentNullException(nameof(s));
 			}
 
-			// Parsing uses the current culture. Text written under a culture whose decimal mark is
-			// a comma splits incorrectly. Empty text throws FormatException.
-			_array = Array.ConvertAll(s.Split(comma), i => double.Parse(i));
+			// Numbers use the invariant culture, whatever the machine's decimal mark. Empty text
+			// throws FormatException.
+			_array = Array.ConvertAll(s.Split(comma), i => double.Parse(i, CultureInfo.InvariantCulture));
 			_text = s;
 		}
 		/// <summary>
@@ -116,7 +117,7 @@ namespace CYDEVIK {
 				throw new ArgumentException(nameof(values));
 			}
 
-			_text = string.Join(comma.ToString(), values);
+			_text = string.Join(comma.ToString(), values.Select(v => v.ToString(CultureInfo.InvariantCulture)));
 			_array = values;
 		}
 		#endregion

@@ -3,6 +3,7 @@ using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Runtime.Serialization;
 using System.Threading;
 using System.Windows.Forms;
 using Xunit;
@@ -65,6 +66,17 @@ namespace CYDEVIK.Tests
             Assert.True(File.Exists(Path.Combine(folder, "AppState.xml")));
             RunMain(form => Assert.Equal(new Size(400, 300), form.Size));
             foreach (var dir in new[] { folder, root }.Where(Directory.Exists)) Directory.Delete(dir, true);
+        }
+
+        [Fact]
+        public void BinaryFileReadsBackOnlyTheTypeAsked()
+        {
+            var path = Path.GetTempFileName();
+            BinaryFile.Save(path, "00-11-22-33-44-55");
+            Assert.Equal("00-11-22-33-44-55", BinaryFile.Load<string>(path));
+            BinaryFile.Save(path, new Version(1, 2));
+            Assert.Throws<SerializationException>(() => BinaryFile.Load<string>(path));
+            File.Delete(path);
         }
 
         [Fact]

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -95,6 +96,16 @@ namespace CYDEVIK.Tests
         });
 
         [Fact]
+        public void SaveAsBeforeMeasuringOpensAgain() => StartTests.RunMain(form =>
+        {
+            var empty = Path.Combine(dir, "empty.xml");
+            ((TextBox)F(F(form, "ctag"), "txtLot")).Text = "L7";
+            Menu(form, "tsmSaveAs", empty);
+            Menu(form, "tsmOpen", empty);
+            Assert.Equal("L7", ((ControlTag)F(form, "ctag")).GetTag().Lot);
+        });
+
+        [Fact]
         public void SelectingACellDrawsItsSpectraAndTheMapOfTheChosenLayerTraceAndZone() => Viewer(form =>
         {
             var cmap = (ControlMap)F(form, "cmap");
@@ -148,6 +159,20 @@ namespace CYDEVIK.Tests
             Assert.Equal(((double?)-40, (double?)67, (double?)double.MinValue), (r.ToMap("Top", 1, 2, 3, 2, 9)[1, 0], r.ToMap("Top", 1, 2, 3, 2, 9, 107)[1, 0], r.ToMap("Top", 1, 2, 3, 5, 9)[1, 0]));
             Assert.Throws<IndexOutOfRangeException>(() => r.ToMap("Bottom", 1, 1, 1, 0, 2));
             Assert.Throws<ArgumentException>(() => r.Spectrums[0].GetRangedPeakLevel(2, 1));
+        }
+
+        [Fact]
+        public void SpectrumTextKeepsItsValuesUnderACommaCulture()
+        {
+            var culture = CultureInfo.CurrentCulture;
+            CultureInfo.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                var s = new Spectrum { Values = new[] { -60.5, -90.25 } };
+                Assert.Equal("-60.5,-90.25", s.Text);
+                Assert.Equal(new[] { -60.5, -90.25 }, new Spectrum { Text = s.Text }.Values);
+            }
+            finally { CultureInfo.CurrentCulture = culture; }
         }
 
         [Fact]
