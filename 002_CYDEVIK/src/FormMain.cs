@@ -906,6 +906,9 @@ namespace CYDEVIK
             var c = this.cmap.CurrentCol;
             var l = this.cmap.CurrentLayer;
             var spectrums = result[l, r, c];
+            // A cell with no measured spectra yet has nothing to export.
+            if (!spectrums.Any())
+                return;
             SaveFileDialog the_dialog = new SaveFileDialog();
             the_dialog.Filter = "csv files(*.csv)|*.csv|all files(*.*)|*.*";
             the_dialog.RestoreDirectory = true;

@@ -164,6 +164,10 @@ namespace CYDEVIK.Tests
             data.Result.Set(new Spectrum("Top", 1, 0, 0, "-20,-30"));
             Call(F(form.cinst, "cmbInstrument"), "OnSelectionChangeCommitted", EventArgs.Empty);
             Assert.Empty(data.Result.Spectrums);
+            // Nothing is measured at the cell, so Export CSV writes nothing.
+            var csv = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".csv");
+            ViewerTests.Menu(form, "exportCSVToolStripMenuItem", csv);
+            Assert.False(File.Exists(csv));
         });
 
         [Fact]

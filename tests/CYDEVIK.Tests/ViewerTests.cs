@@ -49,7 +49,7 @@ namespace CYDEVIK.Tests
         static double[] TracePeaks(FormMain form) => ((List<TraceParam>)F(form.ctrace, "traceParamList")).Select(t => t.Trace.Max()).ToArray();
 
         /// <summary>Clicks a menu item and types path into the file dialog it opens; any other box is closed and fails the test.</summary>
-        static void Menu(FormMain form, string item, string path)
+        internal static void Menu(FormMain form, string item, string path)
         {
             string other = null;
             var timer = new Timer { Interval = 100 };
