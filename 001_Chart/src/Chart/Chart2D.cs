@@ -1,9 +1,6 @@
 using System;
-using System.Diagnostics;
 using System.Drawing;
 using System.Drawing.Drawing2D;
-using System.Linq;
-using System.Linq.Expressions;
 using System.Drawing.Imaging;
 using System.Threading.Tasks;
 using System.Runtime.InteropServices;
@@ -42,14 +39,12 @@ namespace Chart
         public static Image CreateBlock<T>(IChartScale scale, int width, int height, T?[,] values)
             where T : struct, IConvertible
         {
-            Stopwatch sw = Stopwatch.StartNew();
-
-            int sw2 = values?.GetLength(0) ?? 0;
+            int sw = values?.GetLength(0) ?? 0;
             int sh = values?.GetLength(1) ?? 0;
             // Scale from output pixel to source index. For example, 10 source columns over 100
             // pixels gives 9/99 per pixel, so pixel 99 maps to column 9.
             // A single pixel column or row maps to source index 0.
-            double wf = width > 1 ? ((double)sw2 - 1) / (width - 1) : 0;
+            double wf = width > 1 ? ((double)sw - 1) / (width - 1) : 0;
             double hf = height > 1 ? ((double)sh - 1) / (height - 1) : 0;
 
             // Null cells become fully transparent white.
@@ -124,8 +119,6 @@ namespace Chart
         public static Image CreateContour<T>(IChartScale scale, int width, int height, T?[,] values)
             where T : struct, IConvertible
         {
-            Stopwatch stopwatch = Stopwatch.StartNew();
-
             // (1) Convert Any type array to double array.
             double?[,] dblmap = new double?[values.GetLength(0), values.GetLength(1)];
             for (int x = 0; x < values.GetLength(0); ++x)
@@ -149,10 +142,10 @@ namespace Chart
                 }
                 else if (d <= 2)
                 {
-                    return (-0.5 * d * d * d -
-                            -2.5 * d * d +
-                            -4.0 * d -
-                            -2.0);
+                    return (-0.5 * d * d * d +
+                            2.5 * d * d -
+                            4.0 * d +
+                            2.0);
                 }
                 else
                 {
@@ -228,7 +221,6 @@ namespace Chart
             });
             Marshal.Copy(buffer, 0, dstData.Scan0, buffer.Length);
             img.UnlockBits(dstData);
-            long tt = stopwatch.ElapsedMilliseconds;
             return img;
         }
         /// <summary>
@@ -237,7 +229,7 @@ namespace Chart
         private static void DrawGrid(Image img, Color clr, int xn, int yn)
         {
             Graphics g = Graphics.FromImage(img);
-            Pen p = new Pen(clr, 1e0f);
+            Pen p = new Pen(clr, 1f);
             p.DashStyle = DashStyle.Dot;
 
             for (int i = 0; i < yn; ++i)
