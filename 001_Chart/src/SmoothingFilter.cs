@@ -10,7 +10,7 @@ internal class SmoothingFilter          //空間スムージング
 
     public static Bitmap Execute(Bitmap bitmap)     //平滑化処理を含むメイン処理
     {
-        Byte[,] bitmap2data =  ToBytesOfGrayscale(bitmap);          //ビットマップを画像データに変換
+        Byte[,] grayscale =  ToBytesOfGrayscale(bitmap);          //ビットマップを画像データに変換
 
         double[,] mask =                            //スムージング用のマスクデータ
             {
@@ -21,27 +21,27 @@ internal class SmoothingFilter          //空間スムージング
 
         // A stage that fails returns null, and the next stage then also fails and returns null, so
         // callers get null rather than an exception.
-        return BytesToBitmap(ImageProcessingForMask(bitmap2data, mask));                      //スムージング処理を行い、処理結果を画像データに変換
+        return BytesToBitmap(ImageProcessingForMask(grayscale, mask));                      //スムージング処理を行い、処理結果を画像データに変換
     }
     private static byte[,] ImageProcessingForMask(byte[,] inputdata, double[,] mask)    //スムージング処理
     {
         try
         {
-            int outDataSizeT = inputdata.GetLength(0);          //画像データの横サイズ
-            int outDataSizeB = inputdata.GetLength(1);          //画像データの縦サイズ
-            byte[,] outdata = new byte[outDataSizeT, outDataSizeB];         //処理後のデータ格納用の2次元配列
+            int outDataWidth = inputdata.GetLength(0);          //画像データの横サイズ
+            int outDataHeight = inputdata.GetLength(1);          //画像データの縦サイズ
+            byte[,] outdata = new byte[outDataWidth, outDataHeight];         //処理後のデータ格納用の2次元配列
 
 
-            for (int outDataY = 0; outDataY < outDataSizeB; outDataY++)     //出力先画像データの行スキャン
+            for (int outDataY = 0; outDataY < outDataHeight; outDataY++)     //出力先画像データの行スキャン
             {
-                for (int outDataX = 0; outDataX < outDataSizeT; outDataX++)      //出力先画像データの列スキャン
+                for (int outDataX = 0; outDataX < outDataWidth; outDataX++)      //出力先画像データの列スキャン
                 {
                     double pixelValue = 0.0;
                     for (int dy = -1; dy <= 1; dy++)    //入力データ行（入力データの判定量）
                     {
                         for (int dx = -1; dx <= 1; dx++)    //入力データ列（入力データの判定量）
                         {
-                            if (outDataX + dx >= 0 && outDataX + dx < outDataSizeT && outDataY + dy >= 0 && outDataY + dy < outDataSizeB)   //入力データの判定
+                            if (outDataX + dx >= 0 && outDataX + dx < outDataWidth && outDataY + dy >= 0 && outDataY + dy < outDataHeight)   //入力データの判定
                             {
                                 // Neighbours outside the image are skipped, not padded, so border
                                 // pixels sum fewer than nine weights and come out darker; a

@@ -65,7 +65,7 @@ namespace Chart
                         // drawn instead of blocks.
                         if (Height < ColorCount)
                         {
-                            PaintLiner(e.Graphics);
+                            PaintLinear(e.Graphics);
                         }
                         else
                         {
@@ -77,7 +77,7 @@ namespace Chart
             }
             base.OnPaint(e);
         }
-        protected virtual void PaintLiner(Graphics g)
+        protected virtual void PaintLinear(Graphics g)
         {
             LinearGradientBrush brush = new LinearGradientBrush(ClientRectangle, default(Color), default(Color), LinearGradientMode.Vertical);
             ColorBlend cb = new ColorBlend();
@@ -93,7 +93,7 @@ namespace Chart
         {
             // Draws ColorCount bands of equal height. Band i shows Maximum -
             // Span*i/(ColorCount-1), so the top band is Maximum and the bottom band is Minimum.
-            float pitchf = (float)Height / (float)ColorCount;
+            float pitchf = (float)Height / ColorCount;
             for (int i = 0; i < ColorCount; ++i)
             {
                 double value = Maximum - Span * i / (ColorCount - 1);
