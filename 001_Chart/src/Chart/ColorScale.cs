@@ -136,7 +136,7 @@ namespace Chart
                 tickCount /= 2;
 
             float y0 = fontheight / 2;
-            float pitchf = (float)(height - fontheight) / (float)tickCount;
+            float pitchf = (float)(height - fontheight) / tickCount;
             decimal min = this.min.Value, max = this.max.Value;
             // Zero ticks gives a zero step instead of dividing by zero.
             decimal step = (0 == tickCount) ? decimal.Zero : (max - min) / tickCount;
@@ -144,7 +144,7 @@ namespace Chart
             // Labels only the inner ticks 1..tickCount-1; the text boxes show the two ends.
             for (int i = 1; i < tickCount; ++i)
             {
-                string text = ((max - i * step)).ToString("0.##");
+                string text = (max - i * step).ToString("0.##");
                 StringFormat sf = new StringFormat();
                 sf.Alignment = StringAlignment.Far;
                 sf.LineAlignment = StringAlignment.Center;

@@ -110,7 +110,7 @@ namespace Chart
         {
             // Enter without Ctrl or Alt commits the text by reassigning Value, which reformats it,
             // clamps it and raises ValueChanged.
-            if ((int)Keys.Return == ((int)keyData & 0xFFFF) && 0 == (keyData & (Keys.Control | Keys.Alt)))
+            if (Keys.Return == (keyData & Keys.KeyCode) && 0 == (keyData & (Keys.Control | Keys.Alt)))
             {
                 this.Value = this.Value;
                 return true;
