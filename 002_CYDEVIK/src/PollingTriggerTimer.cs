@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Windows.Forms;
 using System.Diagnostics;
-using static System.Math;
 
 namespace CYDEVIK {
 	/// <summary>

@@ -1,10 +1,5 @@
-using System;
 using SpectrumAnalyzerInterfaces;
-using System.Threading;
-using System.Windows.Forms;
 using System.Xml.Serialization;
-using static System.Array;
-using static System.Math;
 
 namespace CYDEVIK {
 	/// <summary>
