@@ -112,8 +112,7 @@ namespace CYDEVIK
         #region constructor
         public FormMain()
         {
-            DateTime dt = DateTime.Now;
-            tstamp = dt.ToString();
+            tstamp = DateTime.Now.ToString();
 
             // The culture is fixed to en-US before any parsing so that numbers and dates in files
             // and instrument replies use a dot decimal separator.
@@ -140,8 +139,6 @@ namespace CYDEVIK
             this.tscUNIT.SelectedIndex = 0;
 
             FormSaContExe_Load();
-
-            String[] cmds = Environment.GetCommandLineArgs();
 
             // The form starts as a viewer and becomes a measuring station only when a dongle is
             // found whose term check passes.
@@ -309,9 +306,6 @@ namespace CYDEVIK
         /// <param name="e"></param>
         protected override void OnKeyDown(KeyEventArgs e)
         {
-            // 0x40000 is the Alt bit of Keys; mod is computed but not used below.
-            const Int32 KeyAlt = 0x40000;
-            var mod = (Int32)Control.ModifierKeys & KeyAlt;
             var isView = this.tabControl.SelectedTab?.Name == "tabPage2";
 
             // Arrow keys move the map cursor only on the view tab, when no sweep is running and
@@ -899,9 +893,6 @@ namespace CYDEVIK
             if (result == null)
                 return;
 
-            var i = d.Inst;
-            var det = i?.DET;
-            var mod = i?.MODE;
             var r = this.cmap.CurrentRow;
             var c = this.cmap.CurrentCol;
             var l = this.cmap.CurrentLayer;
@@ -915,9 +906,7 @@ namespace CYDEVIK
 
             if (the_dialog.ShowDialog() == DialogResult.OK)
             {
-                var r2 = this.cmap.CurrentRow;
                 var rmax = this.data.Area.Rows;
-                var c2 = this.cmap.CurrentCol;
                 var cmax = this.data.Area.Columns;
                 Encoding enc = Encoding.ASCII;
                 using (StreamWriter writer = new StreamWriter(the_dialog.FileName, false, enc))
@@ -980,11 +969,9 @@ namespace CYDEVIK
                         ContSA.ZeroOpen(this.data.Inst.Address);
 
                     ContSA.Sweep();
-                    var sw = Stopwatch.StartNew();
                     ContSA.ZeroAbortSA();
 
-                    UInt16 trno = 0;
-                    int n = trno;
+                    int n = 0;
                     var buf = "";
                     String[] arr_mod = ContSA.saParameter.TraceModeCode;
                     String[] arr_det = ContSA.saParameter.DetectorCode;
@@ -1003,7 +990,7 @@ namespace CYDEVIK
                                 // The instrument numbers traces from 1, while the dictionary key n
                                 // stays 0-based.
                                 ContSA.GetTrace(ref buf, n + 1);
-                                traces[(UInt16)n] = buf; trno++;
+                                traces[(UInt16)n] = buf;
                             }
                             n++;
                         }
