@@ -328,7 +328,7 @@ namespace CYDEVIK
         }
         // LightGoldenrodYellow is used as the longest colour name, which gives room for the combo
         // box column.
-        col0 = (int)cg(widestString) + (int)cg(Color.LightGoldenrodYellow.Name);
+        col0 = cg(widestString) + cg(Color.LightGoldenrodYellow.Name);
         this.tlp.Width = col0;
       }
       base.OnFontChanged(e);

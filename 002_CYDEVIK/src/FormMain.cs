@@ -472,11 +472,10 @@ namespace CYDEVIK
         /// </summary>
         private Image getControlImage(Control target)
         {
-            Image image = null;
             var size = target.Size;
 
-            image = new Bitmap(size.Width, size.Height);
-            target.DrawToBitmap(image as Bitmap, new Rectangle(Point.Empty, size));
+            var image = new Bitmap(size.Width, size.Height);
+            target.DrawToBitmap(image, new Rectangle(Point.Empty, size));
             return image;
         }
         #endregion
@@ -1044,7 +1043,7 @@ namespace CYDEVIK
             {
                 try
                 {
-                    this.ctrace.Add(this.data.Inst.DET[(int)t.Key], this.data.Inst.MODE[(int)t.Key],
+                    this.ctrace.Add(this.data.Inst.DET[t.Key], this.data.Inst.MODE[t.Key],
                         Array.ConvertAll(t.Value.Split(new Char[] { ',' }), s => Double.Parse(s)));
                 }
                 catch (Exception ex)
