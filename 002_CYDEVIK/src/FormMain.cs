@@ -377,7 +377,7 @@ namespace CYDEVIK
 
         private void tsmOpen_Click(Object sender, EventArgs e)
         {
-            Util.Show<OpenFileDialog>(this, "xml files(*.xml)|*.xml|all files(*.*)|*.*", path =>
+            Util.Show<OpenFileDialog>(this, Util.FILE_FILTER_XML, path =>
             {
                 var config = ZeroData.Load(path);
                 // The loaded file replaces the current data so that the map, export and Save As
@@ -413,7 +413,7 @@ namespace CYDEVIK
 
         private void tsmSaveAs_Click(Object sender, EventArgs e)
         {
-            Util.Show<SaveFileDialog>(this, "xml files(*.xml)|*.xml|all files(*.*)|*.*", path =>
+            Util.Show<SaveFileDialog>(this, Util.FILE_FILTER_XML, path =>
             {
                 this.data.Tag = this.ctag.GetTag();
                 data.Save(path);
@@ -900,7 +900,7 @@ namespace CYDEVIK
             if (!spectrums.Any())
                 return;
             SaveFileDialog the_dialog = new SaveFileDialog();
-            the_dialog.Filter = "csv files(*.csv)|*.csv|all files(*.*)|*.*";
+            the_dialog.Filter = Util.FILE_FILTER_CSV;
             the_dialog.RestoreDirectory = true;
 
             if (the_dialog.ShowDialog() == DialogResult.OK)
