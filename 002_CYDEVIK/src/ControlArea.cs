@@ -312,7 +312,7 @@ namespace CYDEVIK
     {
       using (Graphics g = this.CreateGraphics())
       {
-        int cg(string s, int padding = 0)
+        int calcWidth(string s, int padding = 0)
         {
           return (int)g.MeasureString(s, this.Font).Width + padding;
         }
@@ -328,7 +328,7 @@ namespace CYDEVIK
         }
         // LightGoldenrodYellow is used as the longest colour name, which gives room for the combo
         // box column.
-        col0 = cg(widestString) + cg(Color.LightGoldenrodYellow.Name);
+        col0 = calcWidth(widestString) + calcWidth(Color.LightGoldenrodYellow.Name);
         this.tlp.Width = col0;
       }
       base.OnFontChanged(e);

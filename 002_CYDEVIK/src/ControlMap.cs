@@ -168,23 +168,23 @@ namespace CYDEVIK
 						{
 							// Builds a sample such as "-0.0" for one decimal place, then formats
 							// whichever bound has the larger magnitude.
-							string text2 = "-0.#";
+							string pattern = "-0.#";
 
 							if (0 < numericUpDown.DecimalPlaces)
 							{
-								string text3 = string.Empty;
+								string zeros = string.Empty;
 
 								for (int i = 0; i < numericUpDown.DecimalPlaces; i++)
 								{
-									text3 += "0";
+									zeros += "0";
 								}
 
-								text2 = text2.Replace("#", text3);
+								pattern = pattern.Replace("#", zeros);
 							}
 
-							string text4 = (Math.Abs(numericUpDown.Minimum) < Math.Abs(numericUpDown.Maximum)) ? numericUpDown.Maximum.ToString(text2) : numericUpDown.Minimum.ToString(text2);
+							string sample = (Math.Abs(numericUpDown.Minimum) < Math.Abs(numericUpDown.Maximum)) ? numericUpDown.Maximum.ToString(pattern) : numericUpDown.Minimum.ToString(pattern);
 							
-							numericUpDown.Width = calcWidth(text4, 20);
+							numericUpDown.Width = calcWidth(sample, 20);
 
 							continue;
 
@@ -570,7 +570,7 @@ namespace CYDEVIK
 		/// one.
 		/// </summary>
 		public
-		void initCombo2(int no)
+		void InitTraceCombo(int no)
 		{
 			this.cmbTrace.Items.Clear();
 

@@ -95,7 +95,7 @@ namespace CYDEVIK
         {
             this.InitializeComponent();
         }
-        private void FormSaContExe_Load()
+        private void initSaContCond()
         {
             /* Initialize ControlSaCondition */
 
@@ -120,7 +120,7 @@ namespace CYDEVIK
             System.Threading.Thread.CurrentThread.CurrentCulture = ci;
             System.Threading.Thread.CurrentThread.CurrentUICulture = ci;
             this.InitializeComponent();
-            cinst.SaChangeEvent += RcvSaChangeEcen;
+            cinst.SaChangeEvent += cinst_SaChangeEvent;
 
             this.configFolderPath = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
             this.configFolderPath += @"\" + Application.CompanyName + @"\" + Application.ProductName;
@@ -138,7 +138,7 @@ namespace CYDEVIK
             }
             this.tscUNIT.SelectedIndex = 0;
 
-            FormSaContExe_Load();
+            initSaContCond();
 
             // The form starts as a viewer and becomes a measuring station only when a dongle is
             // found whose term check passes.
@@ -242,7 +242,7 @@ namespace CYDEVIK
                     SaContCond.ZeroSaSettingValue(SaContCond.SaCond);
 
                     this.numTimeout.Value = config.Inst.Timeout;
-                    cmap.initCombo2(SaContCond.SaDef.Trcch);
+                    cmap.InitTraceCombo(SaContCond.SaDef.Trcch);
                 }
             }
             catch (Exception ex)
@@ -398,7 +398,7 @@ namespace CYDEVIK
                     SaContCond.SaCond = cinst.ZeroSetParameter(config.Inst, SaContCond.SaCond);
                     this.numTimeout.Value = config.Inst.Timeout;
                     this.ctrace.Param = config.Inst;
-                    this.cmap.initCombo2(SaContCond.SaDef.Trcch);
+                    this.cmap.InitTraceCombo(SaContCond.SaDef.Trcch);
                 }
                 this.cmap.SetArea(config.Area);
                 if (config.Inst != null) this.cmap.SetScale(config.Inst.REF);
@@ -743,7 +743,7 @@ namespace CYDEVIK
             // If the reference default does not parse, rv stays 0 and the map scale is set to 0.
             decimal.TryParse(ContSA.SaDef.Ref.Def, out rv);
             this.cmap.SetScale(rv);
-            this.cmap.initCombo2(SaContCond.SaDef.Trcch);
+            this.cmap.InitTraceCombo(SaContCond.SaDef.Trcch);
             if (autoRunState == 1)
                 this.autoRunState = 2;
         }
@@ -832,7 +832,7 @@ namespace CYDEVIK
         /// A change of analyzer settings invalidates the current result, so it is cleared before
         /// redrawing.
         /// </summary>
-        private void RcvSaChangeEcen(object sender)
+        private void cinst_SaChangeEvent(object sender)
         {
             this.data.Result = new ZeroResult();
             this.updateGUI();
