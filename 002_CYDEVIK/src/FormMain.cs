@@ -95,7 +95,7 @@ namespace CYDEVIK
         {
             this.InitializeComponent();
         }
-        private void FormSaContExe_Load()
+        private void initSaContCond()
         {
             /* Initialize ControlSaCondition */
 
@@ -112,8 +112,7 @@ namespace CYDEVIK
         #region constructor
         public FormMain()
         {
-            DateTime dt = DateTime.Now;
-            tstamp = dt.ToString();
+            tstamp = DateTime.Now.ToString();
 
             // The culture is fixed to en-US before any parsing so that numbers and dates in files
             // and instrument replies use a dot decimal separator.
@@ -121,7 +120,7 @@ namespace CYDEVIK
             System.Threading.Thread.CurrentThread.CurrentCulture = ci;
             System.Threading.Thread.CurrentThread.CurrentUICulture = ci;
             this.InitializeComponent();
-            cinst.SaChangeEvent += RcvSaChangeEcen;
+            cinst.SaChangeEvent += cinst_SaChangeEvent;
 
             this.configFolderPath = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
             this.configFolderPath += @"\" + Application.CompanyName + @"\" + Application.ProductName;
@@ -139,9 +138,7 @@ namespace CYDEVIK
             }
             this.tscUNIT.SelectedIndex = 0;
 
-            FormSaContExe_Load();
-
-            String[] cmds = Environment.GetCommandLineArgs();
+            initSaContCond();
 
             // The form starts as a viewer and becomes a measuring station only when a dongle is
             // found whose term check passes.
@@ -245,7 +242,7 @@ namespace CYDEVIK
                     SaContCond.ZeroSaSettingValue(SaContCond.SaCond);
 
                     this.numTimeout.Value = config.Inst.Timeout;
-                    cmap.initCombo2(SaContCond.SaDef.Trcch);
+                    cmap.InitTraceCombo(SaContCond.SaDef.Trcch);
                 }
             }
             catch (Exception ex)
@@ -309,9 +306,6 @@ namespace CYDEVIK
         /// <param name="e"></param>
         protected override void OnKeyDown(KeyEventArgs e)
         {
-            // 0x40000 is the Alt bit of Keys; mod is computed but not used below.
-            const Int32 KeyAlt = 0x40000;
-            var mod = (Int32)Control.ModifierKeys & KeyAlt;
             var isView = this.tabControl.SelectedTab?.Name == "tabPage2";
 
             // Arrow keys move the map cursor only on the view tab, when no sweep is running and
@@ -383,7 +377,7 @@ namespace CYDEVIK
 
         private void tsmOpen_Click(Object sender, EventArgs e)
         {
-            Util.Show<OpenFileDialog>(this, "xml files(*.xml)|*.xml|all files(*.*)|*.*", path =>
+            Util.Show<OpenFileDialog>(this, Util.FILE_FILTER_XML, path =>
             {
                 var config = ZeroData.Load(path);
                 // The loaded file replaces the current data so that the map, export and Save As
@@ -404,7 +398,7 @@ namespace CYDEVIK
                     SaContCond.SaCond = cinst.ZeroSetParameter(config.Inst, SaContCond.SaCond);
                     this.numTimeout.Value = config.Inst.Timeout;
                     this.ctrace.Param = config.Inst;
-                    this.cmap.initCombo2(SaContCond.SaDef.Trcch);
+                    this.cmap.InitTraceCombo(SaContCond.SaDef.Trcch);
                 }
                 this.cmap.SetArea(config.Area);
                 if (config.Inst != null) this.cmap.SetScale(config.Inst.REF);
@@ -419,7 +413,7 @@ namespace CYDEVIK
 
         private void tsmSaveAs_Click(Object sender, EventArgs e)
         {
-            Util.Show<SaveFileDialog>(this, "xml files(*.xml)|*.xml|all files(*.*)|*.*", path =>
+            Util.Show<SaveFileDialog>(this, Util.FILE_FILTER_XML, path =>
             {
                 this.data.Tag = this.ctag.GetTag();
                 data.Save(path);
@@ -478,11 +472,10 @@ namespace CYDEVIK
         /// </summary>
         private Image getControlImage(Control target)
         {
-            Image image = null;
             var size = target.Size;
 
-            image = new Bitmap(size.Width, size.Height);
-            target.DrawToBitmap(image as Bitmap, new Rectangle(Point.Empty, size));
+            var image = new Bitmap(size.Width, size.Height);
+            target.DrawToBitmap(image, new Rectangle(Point.Empty, size));
             return image;
         }
         #endregion
@@ -750,7 +743,7 @@ namespace CYDEVIK
             // If the reference default does not parse, rv stays 0 and the map scale is set to 0.
             decimal.TryParse(ContSA.SaDef.Ref.Def, out rv);
             this.cmap.SetScale(rv);
-            this.cmap.initCombo2(SaContCond.SaDef.Trcch);
+            this.cmap.InitTraceCombo(SaContCond.SaDef.Trcch);
             if (autoRunState == 1)
                 this.autoRunState = 2;
         }
@@ -839,7 +832,7 @@ namespace CYDEVIK
         /// A change of analyzer settings invalidates the current result, so it is cleared before
         /// redrawing.
         /// </summary>
-        private void RcvSaChangeEcen(object sender)
+        private void cinst_SaChangeEvent(object sender)
         {
             this.data.Result = new ZeroResult();
             this.updateGUI();
@@ -899,9 +892,6 @@ namespace CYDEVIK
             if (result == null)
                 return;
 
-            var i = d.Inst;
-            var det = i?.DET;
-            var mod = i?.MODE;
             var r = this.cmap.CurrentRow;
             var c = this.cmap.CurrentCol;
             var l = this.cmap.CurrentLayer;
@@ -910,14 +900,12 @@ namespace CYDEVIK
             if (!spectrums.Any())
                 return;
             SaveFileDialog the_dialog = new SaveFileDialog();
-            the_dialog.Filter = "csv files(*.csv)|*.csv|all files(*.*)|*.*";
+            the_dialog.Filter = Util.FILE_FILTER_CSV;
             the_dialog.RestoreDirectory = true;
 
             if (the_dialog.ShowDialog() == DialogResult.OK)
             {
-                var r2 = this.cmap.CurrentRow;
                 var rmax = this.data.Area.Rows;
-                var c2 = this.cmap.CurrentCol;
                 var cmax = this.data.Area.Columns;
                 Encoding enc = Encoding.ASCII;
                 using (StreamWriter writer = new StreamWriter(the_dialog.FileName, false, enc))
@@ -980,11 +968,9 @@ namespace CYDEVIK
                         ContSA.ZeroOpen(this.data.Inst.Address);
 
                     ContSA.Sweep();
-                    var sw = Stopwatch.StartNew();
                     ContSA.ZeroAbortSA();
 
-                    UInt16 trno = 0;
-                    int n = trno;
+                    int n = 0;
                     var buf = "";
                     String[] arr_mod = ContSA.saParameter.TraceModeCode;
                     String[] arr_det = ContSA.saParameter.DetectorCode;
@@ -1003,7 +989,7 @@ namespace CYDEVIK
                                 // The instrument numbers traces from 1, while the dictionary key n
                                 // stays 0-based.
                                 ContSA.GetTrace(ref buf, n + 1);
-                                traces[(UInt16)n] = buf; trno++;
+                                traces[(UInt16)n] = buf;
                             }
                             n++;
                         }
@@ -1057,7 +1043,7 @@ namespace CYDEVIK
             {
                 try
                 {
-                    this.ctrace.Add(this.data.Inst.DET[(int)t.Key], this.data.Inst.MODE[(int)t.Key],
+                    this.ctrace.Add(this.data.Inst.DET[t.Key], this.data.Inst.MODE[t.Key],
                         Array.ConvertAll(t.Value.Split(new Char[] { ',' }), s => Double.Parse(s)));
                 }
                 catch (Exception ex)
