@@ -132,7 +132,7 @@ namespace SpectrumAnalyzerInterfaces
 
             // Bound after InitializeEvent so the unit handler is already attached. With no
             // instrument yet, the handler only updates the Ref unit text.
-            var items = (YUnitType[])Enum.GetValues(typeof(YUnitType));
+            var items = Enum.GetValues(typeof(YUnitType));
             cmbUNIT.DataSource = items;
         }
 

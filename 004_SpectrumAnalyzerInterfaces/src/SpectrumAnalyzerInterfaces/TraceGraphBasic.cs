@@ -131,9 +131,9 @@ namespace SpectrumAnalyzerInterfaces {
 			items[1,6]=star(p?.AutoVBW);
 			items[0,2]=$"{p?.ATT??0} dB";
 			items[1,2]=Level.GetText(Ref+UnitOffset,LevelUnit);
-			items[1,5]=new SIUnit.Second((decimal)(p?.SWT??0));
-			items[0,8]=new SIUnit.Hertz((decimal)(p?.RBW??0));
-			items[1,8]=new SIUnit.Hertz((decimal)(p?.VBW??0));
+			items[1,5]=new SIUnit.Second(p?.SWT??0);
+			items[0,8]=new SIUnit.Hertz(p?.RBW??0);
+			items[1,8]=new SIUnit.Hertz(p?.VBW??0);
 			var normalFont=this.Font;
 			using var boldFont=new Font(normalFont,FontStyle.Bold);
 			float x=0,y=0,w=0;
@@ -280,7 +280,7 @@ namespace SpectrumAnalyzerInterfaces {
 		}
 		protected virtual void DrawHorizontalAxis(Graphics g) {
 			var param=_param;
-			var item0=new SIUnit.Hertz((decimal)(param?.FreqSTAR??0));
+			var item0=new SIUnit.Hertz(param?.FreqSTAR??0);
 			var item1=(param?.PTS??0).ToString(formatSweepPoint);
 			SIUnit.SiUnitBase item2=null;
 			// With zero span the right-hand label shows the sweep time instead of the stop
@@ -306,7 +306,7 @@ namespace SpectrumAnalyzerInterfaces {
 				// Items are spread evenly from the left edge to the right edge, and the last one
 				// is right-aligned.
 				var x=(float)i*(Width-1-g.MeasureString(text,font).Width)/(items.Length-1);
-				g.DrawString(text,font,brush,x,(float)(y-font.Height));
+				g.DrawString(text,font,brush,x,y-font.Height);
 			}
 		}
 		#endregion
@@ -342,7 +342,7 @@ namespace SpectrumAnalyzerInterfaces {
 		protected decimal YtoLevel<T>(T y)
 			where T:struct,IConvertible {
 			var rec=this.GraphRectangle;
-			var ratio=(y.ToDecimal(null)-rec.Y)/(decimal)(rec.Height-1);
+			var ratio=(y.ToDecimal(null)-rec.Y)/(rec.Height-1);
 			// The grid spans Div*10 level units below Ref, and y is a control coordinate.
 			return Ref-Div*divs*ratio;
 		}
