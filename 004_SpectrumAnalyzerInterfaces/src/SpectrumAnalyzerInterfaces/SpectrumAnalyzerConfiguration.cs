@@ -265,57 +265,52 @@ namespace SpectrumAnalyzerInterfaces
         }
 
         /// <summary>
-        /// Writes into p and returns that same object, since cp is only another name for p. A null
-        /// value returns null and leaves p untouched.
+        /// Writes into p and returns that same object. A null value returns null and leaves p
+        /// untouched.
         /// </summary>
         public EmcScan.ClassSaParameter ZeroSetParameter(ISpectrumAnalyzerParameter value, EmcScan.ClassSaParameter p)
         {
             if (value is null)
                 return null;
 
-            EmcScan.ClassSaParameter cp = p;
-
             // Hz back to MHz as text, keeping fractions. For example, 2,500,000 gives "2.5".
             p.FreqStart = (value.FreqSTAR / 1000000).ToString();
-            cp.FreqStop = (value.FreqSTOP / 1000000).ToString();
-            cp.FreqDCcoupl = value.COUPLE == DC ? true : false;
+            p.FreqStop = (value.FreqSTOP / 1000000).ToString();
+            p.FreqDCcoupl = value.COUPLE == DC ? true : false;
 
             // PREAMP must hold an integer string, otherwise Int32.Parse throws FormatException.
-            cp.PreAmp = Int32.Parse(value.PREAMP);
-            cp.ReferenceLevelDbm = value.REF.ToString();
-            cp.ReferenceLevelDbm = value.REF.ToString();
-            cp.AttDb = value.ATT.ToString();
-            cp.SweepTimeS = (value.SWT * 1000).ToString();
-            cp.Rbw = (value.RBW / 1000).ToString();
-            cp.Vbw = (value.VBW / 1000).ToString();
-            cp.SweepCount = value.CNT.ToString();
-            cp.TracePoint = value.PTS.ToString();
-            cp.AttAuto = value.AutoATT;
-            cp.SweepTimeAuto = value.AutoSWT;
-            cp.RbwAuto = value.AutoRBW;
-            cp.VbwAuto = value.AutoVBW;
+            p.PreAmp = Int32.Parse(value.PREAMP);
+            p.ReferenceLevelDbm = value.REF.ToString();
+            p.ReferenceLevelDbm = value.REF.ToString();
+            p.AttDb = value.ATT.ToString();
+            p.SweepTimeS = (value.SWT * 1000).ToString();
+            p.Rbw = (value.RBW / 1000).ToString();
+            p.Vbw = (value.VBW / 1000).ToString();
+            p.SweepCount = value.CNT.ToString();
+            p.TracePoint = value.PTS.ToString();
+            p.AttAuto = value.AutoATT;
+            p.SweepTimeAuto = value.AutoSWT;
+            p.RbwAuto = value.AutoRBW;
+            p.VbwAuto = value.AutoVBW;
 
-            cp.FreqCheckCS = value.SelCS;
+            p.FreqCheckCS = value.SelCS;
 
             // トレース
-            int[] det = new int[6], mode = new int[6];
-            det = value.DETn;
-            mode = value.MODEn;
-            // The arrays are shared, not copied, so later changes through value also show in cp.
-            cp.DetectorN = det;
-            cp.TraceModeN = mode;
+            // The arrays are shared, not copied, so later changes through value also show in p.
+            p.DetectorN = value.DETn;
+            p.TraceModeN = value.MODEn;
 
-            cp.TrigMode = value.TrigMode;
-            cp.TrigSlope = value.TrigSlope;
-            cp.TrigLevel = value.TrigLevel;
-            cp.TrigRetryL = value.TrigRetryL;
-            cp.TrigDelay = value.TrigDelay;
-            cp.TrigTimout = value.TrigTimout;
-            cp.TracePoint2 = value.Points2;
-            cp.AddCommand = value.AddCmd;
-            cp.SaName = value.Model;
+            p.TrigMode = value.TrigMode;
+            p.TrigSlope = value.TrigSlope;
+            p.TrigLevel = value.TrigLevel;
+            p.TrigRetryL = value.TrigRetryL;
+            p.TrigDelay = value.TrigDelay;
+            p.TrigTimout = value.TrigTimout;
+            p.TracePoint2 = value.Points2;
+            p.AddCommand = value.AddCmd;
+            p.SaName = value.Model;
 
-            return cp;
+            return p;
         }
 
         /// <summary>
@@ -597,7 +592,6 @@ namespace SpectrumAnalyzerInterfaces
             ContSAD.Read(ContSA.saDefine.DefFileName);
 
             // 定義ファイルの値で各コントロールボックスの設定値を変更
-            var m = _instrument;
 
             // Start Stop周波数
             txtFreq1.Minimum = txtFreq2.Minimum= 0;
