@@ -22,7 +22,7 @@ namespace SpectrumAnalyzerInterfaces
         private const string AC = "AC";
         private const string DC = "DC";
 
-        private EmcScan.ClassControlSA ContSA = new EmcScan.ClassControlSA(3);     // スペアナ制御共通ジャンルインスタンス生成
+        private EmcScan.ClassControlSA ContSA = new EmcScan.ClassControlSA((int)EmcScan.Logging.Level.Msg);     // スペアナ制御共通ジャンルインスタンス生成
         private EmcScan.ClassSaDefine ContSAD = new EmcScan.ClassSaDefine();        // スペアナ制御定義クラスインスタンス生成
 
         private EmcScan.ControlSaCondition SaContCond;

@@ -500,7 +500,7 @@ namespace SpectrumAnalyzerInterfaces
                         // The top edge becomes the new reference level and the height is split
                         // into 10 divisions, with at least 1 unit per division.
                         decimal refh = this.YtoLevel(y);
-                        decimal div = Math.Max(1, (refh - this.YtoLevel(bottom)) / 10);
+                        decimal div = Math.Max(1, (refh - this.YtoLevel(bottom)) / divs);
                         this._ref = refh;
                         this._div = div;
                     }
@@ -529,7 +529,7 @@ namespace SpectrumAnalyzerInterfaces
             {
                 SetFreqAxis(_param.FreqSTAR, _param.FreqSTOP);
                 _ref = _param.REF;
-                _div = 10;
+                _div = defaultDiv;
                 this.OnChanged(new SaDisplayEventArgs(this.ZoneStarHz, this.ZoneStopHz, this.ZoneStarIndex, this.ZoneStopIndex));
                 this.Refresh();
             }
