@@ -72,7 +72,7 @@ namespace SpectrumAnalyzerInterfaces
         /// <summary>
         /// An id past the last check box returns false instead of throwing.
         /// </summary>
-        public bool ReadSpectrumCheckBox2(int id) //スペクトラムがチェックされている場合は true
+        public bool ReadSpectrumCheckBox(int id) //スペクトラムがチェックされている場合は true
         {
             CheckBox c;
             

@@ -631,16 +631,16 @@ namespace SpectrumAnalyzerInterfaces
             }
 
             // Y軸
-            int YUnit = 0;
+            int unitIndex = 0;
             // The last matching name wins. With no match, index 0 is used.
             for (int i = 0; i < cmbUNIT.Items.Count; i++)
             {
                 if (cmbUNIT.Items[i].ToString() == ContSAD.Ref.Unit)
                 {
-                    YUnit = i;
+                    unitIndex = i;
                 }
             }
-            if (cmbUNIT.Items.Count != 0) cmbUNIT.SelectedIndex = YUnit;
+            if (cmbUNIT.Items.Count != 0) cmbUNIT.SelectedIndex = unitIndex;
 
             // ref　※ここから下は"操作パネルのComboboxを変更する"操作だけでテキストを直接変更しているわけではない
             txtRef.Minimum = Convert.ToDecimal(ContSA.SaDef.Ref.Min);
@@ -668,8 +668,8 @@ namespace SpectrumAnalyzerInterfaces
             ComboBox[] DETs = { cmbDET1, cmbDET2, cmbDET3, cmbDET4, cmbDET5, cmbDET6 };
             ComboBox[] MODEs = { cmbMODE1, cmbMODE2, cmbMODE3, cmbMODE4, cmbMODE5, cmbMODE6 };
             // Index 0 is set only when a list is bound, because a null DataSource leaves no items.
-            Array.ForEach(DETs, i => { i.DataSource = ContSA.Detectors; if (ContSA.Detectors != null) i.SelectedIndex = 0; });
-            Array.ForEach(MODEs, i => { i.DataSource = ContSA.TraceModes; if (ContSA.TraceModes != null) i.SelectedIndex = 0; });
+            Array.ForEach(DETs, box => { box.DataSource = ContSA.Detectors; if (ContSA.Detectors != null) box.SelectedIndex = 0; });
+            Array.ForEach(MODEs, box => { box.DataSource = ContSA.TraceModes; if (ContSA.TraceModes != null) box.SelectedIndex = 0; });
 
             tabControl.TabPages.Clear();
             // Shows Trcch + 1 pages in their designer order, capped at the number of stored pages.

@@ -134,7 +134,7 @@ namespace SpectrumAnalyzerInterfaces
         }
         public bool readSpectrumCheckBox(int id)
         {
-            return configControl.ReadSpectrumCheckBox2(id);
+            return configControl.ReadSpectrumCheckBox(id);
         }
         public int getSpectrumCheckBoxNum()
         {

@@ -267,9 +267,9 @@ namespace SpectrumAnalyzerInterfaces {
 			g.FillPolygon(b1,m);
 		}
 		protected void DrawMarkerValue(Graphics g,Size s,int row,double freq,double level) {
-			var huertzText=new SIUnit.Hertz((decimal)freq);
+			var hertzText=new SIUnit.Hertz((decimal)freq);
 			var valueText=Level.GetText(level+UnitOffset,LevelUnit);
-			var text=$"{huertzText}, {valueText}";
+			var text=$"{hertzText}, {valueText}";
 			var size=g.MeasureString(text,Font);
 			var x=s.Width-1-size.Width;
 			// Each trace's marker text uses its own row in the top-right corner, indexed by trace
