@@ -22,7 +22,7 @@ namespace SpectrumAnalyzerInterfaces
         private const string AC = "AC";
         private const string DC = "DC";
 
-        private EmcScan.ClassControlSA ContSA = new EmcScan.ClassControlSA(3);     // スペアナ制御共通ジャンルインスタンス生成
+        private EmcScan.ClassControlSA ContSA = new EmcScan.ClassControlSA((int)EmcScan.Logging.Level.Msg);     // スペアナ制御共通ジャンルインスタンス生成
         private EmcScan.ClassSaDefine ContSAD = new EmcScan.ClassSaDefine();        // スペアナ制御定義クラスインスタンス生成
 
         private EmcScan.ControlSaCondition SaContCond;
@@ -132,7 +132,7 @@ namespace SpectrumAnalyzerInterfaces
 
             // Bound after InitializeEvent so the unit handler is already attached. With no
             // instrument yet, the handler only updates the Ref unit text.
-            var items = (YUnitType[])Enum.GetValues(typeof(YUnitType));
+            var items = Enum.GetValues(typeof(YUnitType));
             cmbUNIT.DataSource = items;
         }
 
@@ -265,57 +265,52 @@ namespace SpectrumAnalyzerInterfaces
         }
 
         /// <summary>
-        /// Writes into p and returns that same object, since cp is only another name for p. A null
-        /// value returns null and leaves p untouched.
+        /// Writes into p and returns that same object. A null value returns null and leaves p
+        /// untouched.
         /// </summary>
         public EmcScan.ClassSaParameter ZeroSetParameter(ISpectrumAnalyzerParameter value, EmcScan.ClassSaParameter p)
         {
             if (value is null)
                 return null;
 
-            EmcScan.ClassSaParameter cp = p;
-
             // Hz back to MHz as text, keeping fractions. For example, 2,500,000 gives "2.5".
             p.FreqStart = (value.FreqSTAR / 1000000).ToString();
-            cp.FreqStop = (value.FreqSTOP / 1000000).ToString();
-            cp.FreqDCcoupl = value.COUPLE == DC ? true : false;
+            p.FreqStop = (value.FreqSTOP / 1000000).ToString();
+            p.FreqDCcoupl = value.COUPLE == DC ? true : false;
 
             // PREAMP must hold an integer string, otherwise Int32.Parse throws FormatException.
-            cp.PreAmp = Int32.Parse(value.PREAMP);
-            cp.ReferenceLevelDbm = value.REF.ToString();
-            cp.ReferenceLevelDbm = value.REF.ToString();
-            cp.AttDb = value.ATT.ToString();
-            cp.SweepTimeS = (value.SWT * 1000).ToString();
-            cp.Rbw = (value.RBW / 1000).ToString();
-            cp.Vbw = (value.VBW / 1000).ToString();
-            cp.SweepCount = value.CNT.ToString();
-            cp.TracePoint = value.PTS.ToString();
-            cp.AttAuto = value.AutoATT;
-            cp.SweepTimeAuto = value.AutoSWT;
-            cp.RbwAuto = value.AutoRBW;
-            cp.VbwAuto = value.AutoVBW;
+            p.PreAmp = Int32.Parse(value.PREAMP);
+            p.ReferenceLevelDbm = value.REF.ToString();
+            p.ReferenceLevelDbm = value.REF.ToString();
+            p.AttDb = value.ATT.ToString();
+            p.SweepTimeS = (value.SWT * 1000).ToString();
+            p.Rbw = (value.RBW / 1000).ToString();
+            p.Vbw = (value.VBW / 1000).ToString();
+            p.SweepCount = value.CNT.ToString();
+            p.TracePoint = value.PTS.ToString();
+            p.AttAuto = value.AutoATT;
+            p.SweepTimeAuto = value.AutoSWT;
+            p.RbwAuto = value.AutoRBW;
+            p.VbwAuto = value.AutoVBW;
 
-            cp.FreqCheckCS = value.SelCS;
+            p.FreqCheckCS = value.SelCS;
 
             // トレース
-            int[] det = new int[6], mode = new int[6];
-            det = value.DETn;
-            mode = value.MODEn;
-            // The arrays are shared, not copied, so later changes through value also show in cp.
-            cp.DetectorN = det;
-            cp.TraceModeN = mode;
+            // The arrays are shared, not copied, so later changes through value also show in p.
+            p.DetectorN = value.DETn;
+            p.TraceModeN = value.MODEn;
 
-            cp.TrigMode = value.TrigMode;
-            cp.TrigSlope = value.TrigSlope;
-            cp.TrigLevel = value.TrigLevel;
-            cp.TrigRetryL = value.TrigRetryL;
-            cp.TrigDelay = value.TrigDelay;
-            cp.TrigTimout = value.TrigTimout;
-            cp.TracePoint2 = value.Points2;
-            cp.AddCommand = value.AddCmd;
-            cp.SaName = value.Model;
+            p.TrigMode = value.TrigMode;
+            p.TrigSlope = value.TrigSlope;
+            p.TrigLevel = value.TrigLevel;
+            p.TrigRetryL = value.TrigRetryL;
+            p.TrigDelay = value.TrigDelay;
+            p.TrigTimout = value.TrigTimout;
+            p.TracePoint2 = value.Points2;
+            p.AddCommand = value.AddCmd;
+            p.SaName = value.Model;
 
-            return cp;
+            return p;
         }
 
         /// <summary>
@@ -597,7 +592,6 @@ namespace SpectrumAnalyzerInterfaces
             ContSAD.Read(ContSA.saDefine.DefFileName);
 
             // 定義ファイルの値で各コントロールボックスの設定値を変更
-            var m = _instrument;
 
             // Start Stop周波数
             txtFreq1.Minimum = txtFreq2.Minimum= 0;
@@ -637,16 +631,16 @@ namespace SpectrumAnalyzerInterfaces
             }
 
             // Y軸
-            int YUnit = 0;
+            int unitIndex = 0;
             // The last matching name wins. With no match, index 0 is used.
             for (int i = 0; i < cmbUNIT.Items.Count; i++)
             {
                 if (cmbUNIT.Items[i].ToString() == ContSAD.Ref.Unit)
                 {
-                    YUnit = i;
+                    unitIndex = i;
                 }
             }
-            if (cmbUNIT.Items.Count != 0) cmbUNIT.SelectedIndex = YUnit;
+            if (cmbUNIT.Items.Count != 0) cmbUNIT.SelectedIndex = unitIndex;
 
             // ref　※ここから下は"操作パネルのComboboxを変更する"操作だけでテキストを直接変更しているわけではない
             txtRef.Minimum = Convert.ToDecimal(ContSA.SaDef.Ref.Min);
@@ -674,8 +668,8 @@ namespace SpectrumAnalyzerInterfaces
             ComboBox[] DETs = { cmbDET1, cmbDET2, cmbDET3, cmbDET4, cmbDET5, cmbDET6 };
             ComboBox[] MODEs = { cmbMODE1, cmbMODE2, cmbMODE3, cmbMODE4, cmbMODE5, cmbMODE6 };
             // Index 0 is set only when a list is bound, because a null DataSource leaves no items.
-            Array.ForEach(DETs, i => { i.DataSource = ContSA.Detectors; if (ContSA.Detectors != null) i.SelectedIndex = 0; });
-            Array.ForEach(MODEs, i => { i.DataSource = ContSA.TraceModes; if (ContSA.TraceModes != null) i.SelectedIndex = 0; });
+            Array.ForEach(DETs, box => { box.DataSource = ContSA.Detectors; if (ContSA.Detectors != null) box.SelectedIndex = 0; });
+            Array.ForEach(MODEs, box => { box.DataSource = ContSA.TraceModes; if (ContSA.TraceModes != null) box.SelectedIndex = 0; });
 
             tabControl.TabPages.Clear();
             // Shows Trcch + 1 pages in their designer order, capped at the number of stored pages.
