@@ -1,5 +1,4 @@
 Imports System.Threading
-Imports System.Threading.Thread
 
 ''' <summary>
 ''' Driver for one instrument. Command strings come from saDefine and settings from saParameter, and

@@ -1,9 +1,3 @@
-Imports System.Threading
-Imports EMC_Scan
-Imports VB = Microsoft.VisualBasic
-Imports System.IO
-
-
 Partial Friend Class FormSaContLib
     Inherits System.Windows.Forms.Form
 
