@@ -1,7 +1,3 @@
-Imports System.Threading
-
-Imports Ivi.Visa.Interop
-
 Public Class DriverBase
     Private _visaSession As IVisaSession = Nothing
     Private _instObj As FormattedIO488 = Nothing
