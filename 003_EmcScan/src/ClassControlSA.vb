@@ -160,7 +160,6 @@ Public Class ClassControlSA
     ''' <remarks></remarks>
     Public Sub ZeroOpen(ByVal vAddr As String)
         ' LiveMode comes from the definition's LIVEDEF, or is True when no definition is loaded.
-        Dim newAddr As String = vAddr
         If IsNothing(saDefine) Then
             log.Write("◆　LiveMode　On", Logging.Level.Errs)
             '★2019-03-27難あり修正　※私のミス
@@ -176,7 +175,7 @@ Public Class ClassControlSA
         If LiveMode = True Then
             Try
                 log.Write("★　ClassControlSA.Open", Logging.Level.Errs)
-                Open_(newAddr, If(IsNothing(saDefine), "", saDefine.TermChar))                  'ClassDriverBase.Open
+                Open_(vAddr, If(IsNothing(saDefine), "", saDefine.TermChar))                  'ClassDriverBase.Open
                 TimeOut = 10000
                 Debug.Print(TimeOut.ToString)
             Catch ex As Exception
@@ -872,7 +871,6 @@ Public Class ClassControlSA
             If AbortSA_ Then Exit Do
             If TimeOutms <= elapTimeS.TotalMilliseconds Then Exit Do
         Loop
-        Dim estimatedTime = elapTimeS.TotalMilliseconds
 
     End Sub
     ''' <summary>
@@ -1130,7 +1128,6 @@ Public Class ClassControlSA
     ''' becomes the trace mode number and the detector is sent again before sweeping.
     ''' </summary>
     Private Sub Sweep_DSA()
-        Dim sw1 As Stopwatch = Stopwatch.StartNew
         Dim s = SaDef.TRMODE(saParameter.TraceMode)
         Dim t0 = SaDef.TRMODE(0)
         If s = t0 Then
@@ -1142,7 +1139,6 @@ Public Class ClassControlSA
             ExecCommand(SaDef.DETSET(saParameter.Detector))
         End If
         ExecCommand(SaDef.EXESWEP)
-        Dim a1 = sw1.ElapsedMilliseconds
         WaitBySweptCount()
 
         Return
@@ -1591,12 +1587,10 @@ Public Class ClassControlSA
     ''' buffer is 100+4×TracePoint bytes.
     ''' </summary>
     Private Sub CalcTraceDataRIGOL_DSA()
-        Dim sw4 As Stopwatch = Stopwatch.StartNew
         Write("FORM REAL,32")
         ' TraceIdx
         Write("TRAC? TRACE" & TraceIdx.ToString)
-        Dim p = saParameter.TracePoint
-        Dim n = CInt(p)
+        Dim n = CInt(saParameter.TracePoint)
         Dim r(100 + 4 * n) As Byte
 
         Read(r)
@@ -1613,13 +1607,8 @@ Public Class ClassControlSA
             ' SA Setting Value = Initial Value - dB Correct
 
         Next
-        sw4.Stop()
-        Dim a1 = sw4.ElapsedMilliseconds
-        sw4.Restart()
         ' readString => ','
         readString = String.Join(",", Array.ConvertAll(traceData, Function(t) t.ToString("###0.0##")))
-        sw4.Stop()
-        Dim a2 = sw4.ElapsedMilliseconds
     End Sub
 
     ''' <summary>

@@ -271,7 +271,6 @@ Public Class DriverBase
     Public Function ReadBinary() As Double()
         Dim readData1 As Single() = {}
         Dim readData2 As Double() = {}
-        Dim workData As Long() = {}
 
         If LiveMode Then
             Try

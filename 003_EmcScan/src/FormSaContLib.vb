@@ -128,8 +128,6 @@ Partial Friend Class FormSaContLib
     End Sub
 
     Private Sub BtnGetTrace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnGetTrace.Click
-        Dim XLvl As Double() = {}
-
         Dim sData As String = ""
 
         BtnGetTrace.Enabled = False
