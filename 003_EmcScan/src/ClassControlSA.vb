@@ -1247,7 +1247,7 @@ Public Class ClassControlSA
 
                 Dim r As Random = New Random()
                 For i = 0 To tp - 1
-                    Trace(i) = CDbl(Math.Round(CDbl(saParameter.ReferenceLevelDbm) - r.NextDouble * 100, 2))
+                    Trace(i) = Math.Round(CDbl(saParameter.ReferenceLevelDbm) - r.NextDouble * 100, 2)
                 Next
             End If
 

@@ -114,7 +114,7 @@ Public Class DriverBase
             End If
 
             DbLog_.Write("★　ClassDriverBase.Open_", Logging.Level.Errs)
-            VisaSession = DirectCast(VisaDefaultRm, IResourceManager3).Open(visaResource, AccessMode.NO_LOCK, 5000, "")
+            VisaSession = VisaDefaultRm.Open(visaResource, AccessMode.NO_LOCK, 5000, "")
             InstObj = New FormattedIO488 With {.IO = DirectCast(VisaSession, IMessage)}
 
             ' "\n" sets LF and "\r" sets CR. Any other non-empty value still enables termination
@@ -164,7 +164,7 @@ Public Class DriverBase
 
         Try
             ' TerminateStr, LF by default, is appended to every command.
-            DirectCast(InstObj, IFormattedIO488).WriteString(writeString & TerminateStr, True)
+            InstObj.WriteString(writeString & TerminateStr, True)
         Catch ex As Exception
             Throw
         End Try
@@ -197,7 +197,7 @@ Public Class DriverBase
     Public Sub Read(ByRef readData As Double)
         If LiveMode Then
             Try
-                readData = CDbl(DirectCast(InstObj, IFormattedIO488).ReadNumber(IEEEASCIIType.ASCIIType_Any, True))
+                readData = CDbl(InstObj.ReadNumber(IEEEASCIIType.ASCIIType_Any, True))
             Catch ex As Exception
                 Throw
             End Try
@@ -209,7 +209,7 @@ Public Class DriverBase
     Public Sub Read(ByRef readData As Integer)
         If LiveMode Then
             Try
-                readData = CInt(DirectCast(InstObj, IFormattedIO488).ReadNumber(IEEEASCIIType.ASCIIType_Any, True))
+                readData = CInt(InstObj.ReadNumber(IEEEASCIIType.ASCIIType_Any, True))
             Catch ex As Exception
                 Throw
             End Try
@@ -276,7 +276,7 @@ Public Class DriverBase
             Try
                 ' Reads an IEEE 488.2 block of 4-byte floats and widens each value to Double. In
                 ' simulation mode the result is an empty array.
-                readData1 = CType(DirectCast(InstObj, IFormattedIO488).ReadIEEEBlock(IEEEBinaryType.BinaryType_R4, True, True), Single())
+                readData1 = CType(InstObj.ReadIEEEBlock(IEEEBinaryType.BinaryType_R4, True, True), Single())
                 readData2 = Array.ConvertAll(readData1, Function(s) CDbl(s))
             Catch ex As Exception
                 Debug.Print(ex.Message)
