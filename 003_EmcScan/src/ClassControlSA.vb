@@ -1176,7 +1176,7 @@ Public Class ClassControlSA
         If IsNothing(CorrFunc_) Then Exit Sub
         ' The argument is an expression, so the delegate's ByRef cannot change FreqHz. For example
         ' 150e6 Hz passes 150.
-        LevelDbm = LevelDbm - CorrFunc_(FreqHz / 1000000)
+        LevelDbm = LevelDbm - CorrFunc_(FreqHz / mega)
 
     End Sub
 
@@ -1201,7 +1201,7 @@ Public Class ClassControlSA
             End If
 
             If IsNothing(CorrFunc_) Then Exit Sub
-            LevelDbm = LevelDbm - CorrFunc_(FreqHz / 1000000)
+            LevelDbm = LevelDbm - CorrFunc_(FreqHz / mega)
 
         Catch ex As Exception
             Throw

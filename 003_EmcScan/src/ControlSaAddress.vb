@@ -168,17 +168,17 @@ Public Class ControlSaAddress
             Return
         End If
         'inteface option
-        If (SaDefine.Inteface And 1) > 0 Then
+        If (SaDefine.Inteface And ClassSaDefine.InterfaceMode.GPIB) > 0 Then
             RbGpib.Enabled = True
         Else
             RbGpib.Enabled = False
         End If
-        If (SaDefine.Inteface And 2) > 0 Then
+        If (SaDefine.Inteface And ClassSaDefine.InterfaceMode.LAN) > 0 Then
             RbLan.Enabled = True
         Else
             RbLan.Enabled = False
         End If
-        If (SaDefine.Inteface And 4) > 0 Then
+        If (SaDefine.Inteface And ClassSaDefine.InterfaceMode.USB) > 0 Then
             RbUSB.Enabled = True
         Else
             RbUSB.Enabled = False

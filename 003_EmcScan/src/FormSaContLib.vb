@@ -5,7 +5,7 @@ Partial Friend Class FormSaContLib
     ''' One shared instance serves every use of this form. The selection and parameter dialogs are
     ''' followed by reads from ContSA, not from the dialogs.
     ''' </summary>
-    Public Shared ContSA As New ClassControlSA(3)
+    Public Shared ContSA As New ClassControlSA(Logging.Level.Msg)
 
     Public Sub New()
         InitializeComponent()
@@ -45,7 +45,7 @@ Partial Friend Class FormSaContLib
 
         Try
             ' These settings are made before Open.
-            ContSA.LogLevel = 3
+            ContSA.LogLevel = Logging.Level.Msg
             ContSA.LiveMode = True
             ContSA.LocalMode = ContSA.SaDef.NoControl
             Debug.WriteLine(" >> Format Clicked. ")
