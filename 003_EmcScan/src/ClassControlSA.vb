@@ -27,7 +27,6 @@ Public Class ClassControlSA
 
     Private Const DefaultTimeoutSec As Integer = 10
 
-    '+ SaContUtil Source File --------------------------------------------------
     ''' <summary>
     ''' Load SA Define the information
     ''' </summary>
@@ -41,9 +40,7 @@ Public Class ClassControlSA
     Public Function GetSaList(directoryPath As String) As String()
         Return SaContUtil.GetSaNames(directoryPath)
     End Function
-    '+ SaContUtil Source File --------------------------------------------------
 
-    '+ GLOBAL VARIABLE
     ''' <summary>
     ''' SA Parameter Container
     ''' </summary>
@@ -478,7 +475,6 @@ Public Class ClassControlSA
                     If value = saDefine.Name Then Exit Property
                     saDefine = Nothing
                 End If
-                '+ SaContUtil Source File --------------------------------------------------
                 If SaContUtil.SaNameArray IsNot Nothing Then
                     For Each sd As ClassSaDefine In SaContUtil.SaDefineArray
                         If sd.Name = value Then
@@ -488,7 +484,6 @@ Public Class ClassControlSA
                         End If
                     Next
                 End If
-                '+ SaContUtil Source File --------------------------------------------------
             End If
         End Set
     End Property
@@ -708,7 +703,6 @@ Public Class ClassControlSA
     ''' <summary>
     ''' SA_Initialize... and Setting SA parametres through Control Panel
     ''' </summary>
-    ''' <remarks>About some bugs in Control Panel, I Improved some code. - 2019/5/8</remarks>
     Public Sub Setup()
         Try
             If LocalMode = False AndAlso SaDef.NoControl = False Then
@@ -740,7 +734,6 @@ Public Class ClassControlSA
                         nowSwtms += SwTimFr * NVal(saParameter.SweepCount, 1)
                     End If
                 End If
-                '2019-04-13-2 Run Time
                 Debug.Print("SweepTs=" & SweepTms.ToString)
                 Debug.Print("nowSw t=" & nowSwtms.ToString)
             End If
@@ -930,9 +923,6 @@ Public Class ClassControlSA
     End Sub
 
     ''' <summary>
-    ''' New version of Ver 1.0.12.0-RC159 - 2019-07-02
-    ''' 1.0.13.51 - 2019/11/06
-    ''' 1.0.13.115-125 2019/11/22
     ''' SaDef.OPCが"STB"の場合のみWaitStb()を使うのはダメです。
     ''' 最初にSweep_()する前に*SRE 1がWRIされませんので、STB?の結果が"0"ですので。
     ''' もう一度、正常化してください。
@@ -967,7 +957,7 @@ Public Class ClassControlSA
 
     End Sub
     ''' <summary>
-    ''' 2019-04-12 upd on working
+    ''' Sweeps by one immediate trigger, waits 1.5 sweep times and aborts the trigger.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub Sweep_Trig()
@@ -982,7 +972,7 @@ Public Class ClassControlSA
         End Try
     End Sub
     ''' <summary>
-    ''' 1.0.13.53 Clone-R3361 Merge Code from Sweep_
+    ''' Sweep for the R3361: polls the status byte after each sweep.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub Sweep_R3361()
@@ -1031,7 +1021,7 @@ Public Class ClassControlSA
         End Try
     End Sub
     ''' <summary>
-    ''' 2019-07-25 R3132 TimeOut Support
+    ''' Sweep for the R3132: polls the status byte after each sweep.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub Sweep_R3132()
@@ -1100,7 +1090,7 @@ Public Class ClassControlSA
         End If
     End Sub
     ''' <summary>
-    ''' New version of Ver 1.0.12.0-RC159 - 2019-07-02
+    ''' Sweeps, then repeats the OPC query until bit 0x10 of the answer clears.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub Sweep_RTO()
@@ -1311,7 +1301,6 @@ Public Class ClassControlSA
     Private Sub CalcTraceData()
         Dim sList As New List(Of String) ' make a String List
         Dim StrAry() As String = readString.Split(CType(",", Char)) 'array devided by ","
-        '2020-09-123 +
         If StrAry.Length < CInt(saParameter.TracePoint) - 1 Then
             ' エラー・受信したデータ数がおかしい
             readString = "Error"
@@ -1354,7 +1343,6 @@ Public Class ClassControlSA
     Private Sub CalcTraceDataADV()
         Dim sList As New List(Of String)
         Dim strAry() As String = readString.Split(CType(",", Char)) 'array devided by ","
-        '2020-09-123 +
         If strAry.Length < CInt(saParameter.TracePoint) - 1 Then
             ' エラー・受信したデータ数がおかしい
             readString = "Error"
@@ -1377,7 +1365,7 @@ Public Class ClassControlSA
         readString = String.Join(",", sList.ToArray) ':Var sList change the Array (For trace data output)
     End Sub
     ''' <summary>
-    ''' CalcTraceDataADV_AT - New Sub - 2019-03-24
+    ''' Binary trace of 2-byte words.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub CalcTraceDataADV_AT()
@@ -1410,7 +1398,7 @@ Public Class ClassControlSA
         readString = String.Join(",", sList.ToArray)
     End Sub
     ''' <summary>
-    ''' CalcTraceDataADV_R3131 - New Sub - 2019-03-30
+    ''' Binary trace of 2-byte words, R3131 scale.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub CalcTraceDataADV_R3131()
@@ -1442,7 +1430,7 @@ Public Class ClassControlSA
         readString = String.Join(",", sList.ToArray)
     End Sub
     ''' <summary>
-    ''' CalcTraceDataADV_R3361 - New Sub - 2019-07-23
+    ''' One text value per point, R3361 scale.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub CalcTraceDataADV_R3361()
@@ -1476,7 +1464,7 @@ Public Class ClassControlSA
         readString = String.Join(",", sList.ToArray)
     End Sub
     ''' <summary>
-    ''' CalcTraceDataADV_R3132 - New Sub - 2019-04-25 V1027+
+    ''' One text value per point, R3132 scale.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub CalcTraceDataADV_R3132()
@@ -1520,7 +1508,6 @@ Public Class ClassControlSA
         ' Values are in hundredths, e.g. "-2050" gives -20.5 before correction.
         Dim sList As New List(Of String)
         Dim StrAry() As String = readString.Split(CType(",", Char)) 'array devided by ","
-        '2020-09-23 +
         If StrAry.Length < CInt(saParameter.TracePoint) - 1 Then
             ' エラー・受信したデータ数がおかしい
             readString = "Error"
@@ -1743,7 +1730,6 @@ Public Class ClassControlSA
 
             ExecCommand(SaDef.AVEOFF)
             ' SET TRACE Mode
-            'ver.0402 - Creating a COMMAND for SetParam Sub
             If SaDef.Trcch > 0 Then
                 ' Checks six slots, 0 to 5, and skips slots without a TraceModeCode. ts counts
                 ' only the slots used, so "$$$" numbers run 1, 2, 3 without gaps. A blank trace
@@ -1797,7 +1783,6 @@ Public Class ClassControlSA
             End If
 
             ' SET TRACE POINT
-            '15th MAR
             If saDefine.Points2 Is Nothing OrElse saDefine.Points2.Length = 0 Then
                 ExecCommand(SaDef.POINTSET & " " & saParameter.TracePoint)
             Else
@@ -1892,7 +1877,6 @@ Public Class ClassControlSA
                     AttDb = AskParam(SaDef.ATTSET, Function(i As String) Double.Parse(i))
                     saParameter.AttAuto = AskParam(RemoveParam(SaDef.ATTAUTO), Function(i As String) IsON(i))
                 End If
-                'this line move
                 saParameter.AttDb = AttDb.ToString
 
                 'SET RESOLUTION BANDWIDTH
@@ -1965,7 +1949,6 @@ Public Class ClassControlSA
                         TPoints = 1001
                     End If
                 ElseIf SaName = "N522xB" Then
-                    ' 2020-04-09-Lap
                     ' Judge "Trace Mode"
                     ExecCommand("QUE :CALC:HOLD:TYPE?")
                     Dim holdtype As String = readString
@@ -2082,7 +2065,6 @@ Public Class ClassControlSA
                     End If
 
                     ' SET TRACE POINT
-                    ' 2019-08-22
                     If SaDef.POINTSET <> "NOP" Then
                         If saDefine.Points2 Is Nothing OrElse saDefine.Points2.Length = 0 Then
                             TPoints = AskParam(SaDef.POINTSET, Function(i As String) Integer.Parse(i))
@@ -2222,7 +2204,6 @@ Public Class ClassControlSA
     ''' Converter exceptions propagate.
     ''' </summary>
     Private Function AskParam(Of T)(command As String, converter As Func(Of String, T)) As T
-        'VAR SET NewMEthod
         If IsNOP(command) Then Return Nothing
 
         'Delimated ';'
@@ -2237,7 +2218,6 @@ Public Class ClassControlSA
         End If
         ExecCommand(command & "?")
 
-        'VAR SET NewMEthod END
         Read(readString)
 
         Console.WriteLine(readString)

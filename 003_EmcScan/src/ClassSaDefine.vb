@@ -35,7 +35,6 @@ Public Class ClassSaDefine
     Public CmdInit() As String
     Public SaPreset() As String
     Public FreqCS() As String
-    '2
     Public FreqA As String
     Public FreqB As String
     Public FreqC As String
@@ -74,7 +73,6 @@ Public Class ClassSaDefine
     Public GOTOLOCAL As String
     Public Version As Integer
     Public Yobi() As String
-    '3
     Public TrigMode() As String = {}
     Public TrigSlope() As String = {}
     Public TrigLevel, TrigRetryL, TrigDelay, TrigTimout As saData
@@ -234,8 +232,8 @@ Public Class ClassSaDefine
             TRIGDELAYSET = CType(Obj, ClassSaDefine).TRIGDELAYSET
             TRIGIMM = CType(Obj, ClassSaDefine).TRIGIMM
             TRIGABORT = CType(Obj, ClassSaDefine).TRIGABORT
-            TermChar = CType(Obj, ClassSaDefine).TermChar        '2
-            Trcch = CType(Obj, ClassSaDefine).Trcch        '2
+            TermChar = CType(Obj, ClassSaDefine).TermChar
+            Trcch = CType(Obj, ClassSaDefine).Trcch
             ' Keeps TermChar non-null, matching its initialiser, when the stored object carries
             ' Nothing.
             If TermChar Is Nothing Then
@@ -269,7 +267,7 @@ Public Class ClassSaDefine
             Dim i As Integer
 
             For Each Sb In s
-                Sb = Sb.Trim '2
+                Sb = Sb.Trim
                 Debug.WriteLine("## Readtext====(2)")
                 If Sb = "" Then Continue For
                 If Sb.StartsWith(";") Then Continue For
@@ -379,7 +377,7 @@ Public Class ClassSaDefine
 
                     Case "INIT"
                         Me.CmdInit = aW(1).Split(",")
-                        ArrayTrim(CmdInit) '2 add TRIM
+                        ArrayTrim(CmdInit)
 
                     Case "FREQA"
                         Me.FreqA = aW(1)
@@ -517,7 +515,7 @@ Public Class ClassSaDefine
     ''' </summary>
     Private Sub ArrayTrim(ByRef W() As String)
         Dim i As Integer
-        For i = 0 To W.Length - 1 '2
+        For i = 0 To W.Length - 1
             W(i) = W(i).Trim().Replace("]", ",")
         Next
     End Sub
