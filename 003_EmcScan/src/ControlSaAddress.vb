@@ -7,7 +7,7 @@ Public Class ControlSaAddress
         If Not RbLan.Checked AndAlso Not RbUSB.Checked Then RbGpib.Checked = True
     End Sub
     ''' <summary>
-    ''' RendalorSa : ClassSaParameter
+    ''' Interface, address and terminator of the condition.
     ''' </summary>
     ''' <value></value>
     ''' <returns></returns>
@@ -34,7 +34,7 @@ Public Class ControlSaAddress
         End Set
     End Property
     ''' <summary>
-    ''' RendalorSaDfine
+    ''' The model's definition; it decides which interfaces can be chosen.
     ''' </summary>
     ''' <value></value>
     ''' <remarks></remarks>

@@ -185,7 +185,7 @@ Partial Friend Class FormSaContLib
             & "[SA選択]でSAを選択しなおす事で、定義ファイルが再読み込みされます")
     End Sub
 
-    Private Sub BtnSetTimeOut_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSetTimeOut.Click
+    Private Sub BtnSetTimeOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSetTimeOut.Click
         ' CInt rounds, so "1500.4" gives 1500.
         Try
             ContSA.TimeOut = CInt(tbTimeOut.Text)
