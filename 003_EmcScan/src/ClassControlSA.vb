@@ -1,3 +1,5 @@
+Imports System.Threading
+
 ''' <summary>
 ''' Driver for one instrument. Command strings come from saDefine and settings from saParameter, and
 ''' ExecCommand interprets the strings. When LiveMode is False nothing is sent and reads return

@@ -1,3 +1,5 @@
+Imports System.IO
+
 ''' <summary>
 ''' Holds one analyser model's command strings and setting limits. Read and Readtext only assign the
 ''' fields present in the source, so any field they skip keeps the value it already had on this

@@ -1,3 +1,5 @@
+Imports System.Globalization
+
 ''' <summary>
 ''' Sweep conditions of the chosen model: frequency (start/stop or center/span), reference level,
 ''' attenuation, RBW, VBW, sweep time, sweep count, trace points, and a detector and trace mode per

@@ -1,3 +1,7 @@
+Imports System.Threading
+
+Imports Ivi.Visa.Interop
+
 Public Class DriverBase
     Private _visaSession As IVisaSession = Nothing
     Private _instObj As FormattedIO488 = Nothing

@@ -1,3 +1,10 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Windows.Forms
+Imports EmcScan
+Imports Xunit
+
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Module Env
