@@ -1,5 +1,4 @@
 Imports System.Threading
-Imports System.Threading.Thread
 
 ''' <summary>
 ''' Driver for one instrument. Command strings come from saDefine and settings from saParameter, and
@@ -30,7 +29,6 @@ Public Class ClassControlSA
 
     Private Const DefaultTimeoutSec As Integer = 10
 
-    '+ SaContUtil Source File --------------------------------------------------
     ''' <summary>
     ''' Load SA Define the information
     ''' </summary>
@@ -44,9 +42,7 @@ Public Class ClassControlSA
     Public Function GetSaList(directoryPath As String) As String()
         Return SaContUtil.GetSaNames(directoryPath)
     End Function
-    '+ SaContUtil Source File --------------------------------------------------
 
-    '+ GLOBAL VARIABLE
     ''' <summary>
     ''' SA Parameter Container
     ''' </summary>
@@ -163,7 +159,6 @@ Public Class ClassControlSA
     ''' <remarks></remarks>
     Public Sub ZeroOpen(ByVal vAddr As String)
         ' LiveMode comes from the definition's LIVEDEF, or is True when no definition is loaded.
-        Dim newAddr As String = vAddr
         If IsNothing(saDefine) Then
             log.Write("◆　LiveMode　On", Logging.Level.Errs)
             '★2019-03-27難あり修正　※私のミス
@@ -179,7 +174,7 @@ Public Class ClassControlSA
         If LiveMode = True Then
             Try
                 log.Write("★　ClassControlSA.Open", Logging.Level.Errs)
-                Open_(newAddr, If(IsNothing(saDefine), "", saDefine.TermChar))                  'ClassDriverBase.Open
+                Open_(vAddr, If(IsNothing(saDefine), "", saDefine.TermChar))                  'ClassDriverBase.Open
                 TimeOut = 10000
                 Debug.Print(TimeOut.ToString)
             Catch ex As Exception
@@ -482,7 +477,6 @@ Public Class ClassControlSA
                     If value = saDefine.Name Then Exit Property
                     saDefine = Nothing
                 End If
-                '+ SaContUtil Source File --------------------------------------------------
                 If SaContUtil.SaNameArray IsNot Nothing Then
                     For Each sd As ClassSaDefine In SaContUtil.SaDefineArray
                         If sd.Name = value Then
@@ -492,7 +486,6 @@ Public Class ClassControlSA
                         End If
                     Next
                 End If
-                '+ SaContUtil Source File --------------------------------------------------
             End If
         End Set
     End Property
@@ -712,7 +705,6 @@ Public Class ClassControlSA
     ''' <summary>
     ''' SA_Initialize... and Setting SA parametres through Control Panel
     ''' </summary>
-    ''' <remarks>About some bugs in Control Panel, I Improved some code. - 2019/5/8</remarks>
     Public Sub Setup()
         Try
             If LocalMode = False AndAlso SaDef.NoControl = False Then
@@ -744,7 +736,6 @@ Public Class ClassControlSA
                         nowSwtms += SwTimFr * NVal(saParameter.SweepCount, 1)
                     End If
                 End If
-                '2019-04-13-2 Run Time
                 Debug.Print("SweepTs=" & SweepTms.ToString)
                 Debug.Print("nowSw t=" & nowSwtms.ToString)
             End If
@@ -875,7 +866,6 @@ Public Class ClassControlSA
             If AbortSA_ Then Exit Do
             If TimeOutms <= elapTimeS.TotalMilliseconds Then Exit Do
         Loop
-        Dim estimatedTime = elapTimeS.TotalMilliseconds
 
     End Sub
     ''' <summary>
@@ -935,9 +925,6 @@ Public Class ClassControlSA
     End Sub
 
     ''' <summary>
-    ''' New version of Ver 1.0.12.0-RC159 - 2019-07-02
-    ''' 1.0.13.51 - 2019/11/06
-    ''' 1.0.13.115-125 2019/11/22
     ''' SaDef.OPCが"STB"の場合のみWaitStb()を使うのはダメです。
     ''' 最初にSweep_()する前に*SRE 1がWRIされませんので、STB?の結果が"0"ですので。
     ''' もう一度、正常化してください。
@@ -972,7 +959,7 @@ Public Class ClassControlSA
 
     End Sub
     ''' <summary>
-    ''' 2019-04-12 upd on working
+    ''' Sweeps by one immediate trigger, waits 1.5 sweep times and aborts the trigger.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub Sweep_Trig()
@@ -987,7 +974,7 @@ Public Class ClassControlSA
         End Try
     End Sub
     ''' <summary>
-    ''' 1.0.13.53 Clone-R3361 Merge Code from Sweep_
+    ''' Sweep for the R3361: polls the status byte after each sweep.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub Sweep_R3361()
@@ -1036,7 +1023,7 @@ Public Class ClassControlSA
         End Try
     End Sub
     ''' <summary>
-    ''' 2019-07-25 R3132 TimeOut Support
+    ''' Sweep for the R3132: polls the status byte after each sweep.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub Sweep_R3132()
@@ -1105,7 +1092,7 @@ Public Class ClassControlSA
         End If
     End Sub
     ''' <summary>
-    ''' New version of Ver 1.0.12.0-RC159 - 2019-07-02
+    ''' Sweeps, then repeats the OPC query until bit 0x10 of the answer clears.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub Sweep_RTO()
@@ -1133,7 +1120,6 @@ Public Class ClassControlSA
     ''' becomes the trace mode number and the detector is sent again before sweeping.
     ''' </summary>
     Private Sub Sweep_DSA()
-        Dim sw1 As Stopwatch = Stopwatch.StartNew
         Dim s = SaDef.TRMODE(saParameter.TraceMode)
         Dim t0 = SaDef.TRMODE(0)
         If s = t0 Then
@@ -1145,7 +1131,6 @@ Public Class ClassControlSA
             ExecCommand(SaDef.DETSET(saParameter.Detector))
         End If
         ExecCommand(SaDef.EXESWEP)
-        Dim a1 = sw1.ElapsedMilliseconds
         WaitBySweptCount()
 
         Return
@@ -1183,7 +1168,7 @@ Public Class ClassControlSA
         If IsNothing(CorrFunc_) Then Exit Sub
         ' The argument is an expression, so the delegate's ByRef cannot change FreqHz. For example
         ' 150e6 Hz passes 150.
-        LevelDbm = LevelDbm - CorrFunc_(FreqHz / 1000000)
+        LevelDbm = LevelDbm - CorrFunc_(FreqHz / mega)
 
     End Sub
 
@@ -1208,7 +1193,7 @@ Public Class ClassControlSA
             End If
 
             If IsNothing(CorrFunc_) Then Exit Sub
-            LevelDbm = LevelDbm - CorrFunc_(FreqHz / 1000000)
+            LevelDbm = LevelDbm - CorrFunc_(FreqHz / mega)
 
         Catch ex As Exception
             Throw
@@ -1254,7 +1239,7 @@ Public Class ClassControlSA
 
                 Dim r As Random = New Random()
                 For i = 0 To tp - 1
-                    Trace(i) = CDbl(Math.Round(CDbl(saParameter.ReferenceLevelDbm) - r.NextDouble * 100, 2))
+                    Trace(i) = Math.Round(CDbl(saParameter.ReferenceLevelDbm) - r.NextDouble * 100, 2)
                 Next
             End If
 
@@ -1318,7 +1303,6 @@ Public Class ClassControlSA
     Private Sub CalcTraceData()
         Dim sList As New List(Of String) ' make a String List
         Dim StrAry() As String = readString.Split(CType(",", Char)) 'array devided by ","
-        '2020-09-123 +
         If StrAry.Length < CInt(saParameter.TracePoint) - 1 Then
             ' エラー・受信したデータ数がおかしい
             readString = "Error"
@@ -1361,7 +1345,6 @@ Public Class ClassControlSA
     Private Sub CalcTraceDataADV()
         Dim sList As New List(Of String)
         Dim strAry() As String = readString.Split(CType(",", Char)) 'array devided by ","
-        '2020-09-123 +
         If strAry.Length < CInt(saParameter.TracePoint) - 1 Then
             ' エラー・受信したデータ数がおかしい
             readString = "Error"
@@ -1384,7 +1367,7 @@ Public Class ClassControlSA
         readString = String.Join(",", sList.ToArray) ':Var sList change the Array (For trace data output)
     End Sub
     ''' <summary>
-    ''' CalcTraceDataADV_AT - New Sub - 2019-03-24
+    ''' Binary trace of 2-byte words.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub CalcTraceDataADV_AT()
@@ -1417,7 +1400,7 @@ Public Class ClassControlSA
         readString = String.Join(",", sList.ToArray)
     End Sub
     ''' <summary>
-    ''' CalcTraceDataADV_R3131 - New Sub - 2019-03-30
+    ''' Binary trace of 2-byte words, R3131 scale.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub CalcTraceDataADV_R3131()
@@ -1449,7 +1432,7 @@ Public Class ClassControlSA
         readString = String.Join(",", sList.ToArray)
     End Sub
     ''' <summary>
-    ''' CalcTraceDataADV_R3361 - New Sub - 2019-07-23
+    ''' One text value per point, R3361 scale.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub CalcTraceDataADV_R3361()
@@ -1483,7 +1466,7 @@ Public Class ClassControlSA
         readString = String.Join(",", sList.ToArray)
     End Sub
     ''' <summary>
-    ''' CalcTraceDataADV_R3132 - New Sub - 2019-04-25 V1027+
+    ''' One text value per point, R3132 scale.
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub CalcTraceDataADV_R3132()
@@ -1527,7 +1510,6 @@ Public Class ClassControlSA
         ' Values are in hundredths, e.g. "-2050" gives -20.5 before correction.
         Dim sList As New List(Of String)
         Dim StrAry() As String = readString.Split(CType(",", Char)) 'array devided by ","
-        '2020-09-23 +
         If StrAry.Length < CInt(saParameter.TracePoint) - 1 Then
             ' エラー・受信したデータ数がおかしい
             readString = "Error"
@@ -1594,12 +1576,10 @@ Public Class ClassControlSA
     ''' buffer is 100+4×TracePoint bytes.
     ''' </summary>
     Private Sub CalcTraceDataRIGOL_DSA()
-        Dim sw4 As Stopwatch = Stopwatch.StartNew
         Write("FORM REAL,32")
         ' TraceIdx
         Write("TRAC? TRACE" & TraceIdx.ToString)
-        Dim p = saParameter.TracePoint
-        Dim n = CInt(p)
+        Dim n = CInt(saParameter.TracePoint)
         Dim r(100 + 4 * n) As Byte
 
         Read(r)
@@ -1616,13 +1596,8 @@ Public Class ClassControlSA
             ' SA Setting Value = Initial Value - dB Correct
 
         Next
-        sw4.Stop()
-        Dim a1 = sw4.ElapsedMilliseconds
-        sw4.Restart()
         ' readString => ','
         readString = String.Join(",", Array.ConvertAll(traceData, Function(t) t.ToString("###0.0##")))
-        sw4.Stop()
-        Dim a2 = sw4.ElapsedMilliseconds
     End Sub
 
     ''' <summary>
@@ -1757,7 +1732,6 @@ Public Class ClassControlSA
 
             ExecCommand(SaDef.AVEOFF)
             ' SET TRACE Mode
-            'ver.0402 - Creating a COMMAND for SetParam Sub
             If SaDef.Trcch > 0 Then
                 ' Checks six slots, 0 to 5, and skips slots without a TraceModeCode. ts counts
                 ' only the slots used, so "$$$" numbers run 1, 2, 3 without gaps. A blank trace
@@ -1811,7 +1785,6 @@ Public Class ClassControlSA
             End If
 
             ' SET TRACE POINT
-            '15th MAR
             If saDefine.Points2 Is Nothing OrElse saDefine.Points2.Length = 0 Then
                 ExecCommand(SaDef.POINTSET & " " & saParameter.TracePoint)
             Else
@@ -1906,7 +1879,6 @@ Public Class ClassControlSA
                     AttDb = AskParam(SaDef.ATTSET, Function(i As String) Double.Parse(i))
                     saParameter.AttAuto = AskParam(RemoveParam(SaDef.ATTAUTO), Function(i As String) IsON(i))
                 End If
-                'this line move
                 saParameter.AttDb = AttDb.ToString
 
                 'SET RESOLUTION BANDWIDTH
@@ -1979,7 +1951,6 @@ Public Class ClassControlSA
                         TPoints = 1001
                     End If
                 ElseIf SaName = "N522xB" Then
-                    ' 2020-04-09-Lap
                     ' Judge "Trace Mode"
                     ExecCommand("QUE :CALC:HOLD:TYPE?")
                     Dim holdtype As String = readString
@@ -2096,7 +2067,6 @@ Public Class ClassControlSA
                     End If
 
                     ' SET TRACE POINT
-                    ' 2019-08-22
                     If SaDef.POINTSET <> "NOP" Then
                         If saDefine.Points2 Is Nothing OrElse saDefine.Points2.Length = 0 Then
                             TPoints = AskParam(SaDef.POINTSET, Function(i As String) Integer.Parse(i))
@@ -2236,7 +2206,6 @@ Public Class ClassControlSA
     ''' Converter exceptions propagate.
     ''' </summary>
     Private Function AskParam(Of T)(command As String, converter As Func(Of String, T)) As T
-        'VAR SET NewMEthod
         If IsNOP(command) Then Return Nothing
 
         'Delimated ';'
@@ -2251,7 +2220,6 @@ Public Class ClassControlSA
         End If
         ExecCommand(command & "?")
 
-        'VAR SET NewMEthod END
         Read(readString)
 
         Console.WriteLine(readString)

@@ -7,7 +7,7 @@ Public Class ControlSaAddress
         If Not RbLan.Checked AndAlso Not RbUSB.Checked Then RbGpib.Checked = True
     End Sub
     ''' <summary>
-    ''' RendalorSa : ClassSaParameter
+    ''' Interface, address and terminator of the condition.
     ''' </summary>
     ''' <value></value>
     ''' <returns></returns>
@@ -34,7 +34,7 @@ Public Class ControlSaAddress
         End Set
     End Property
     ''' <summary>
-    ''' RendalorSaDfine
+    ''' The model's definition; it decides which interfaces can be chosen.
     ''' </summary>
     ''' <value></value>
     ''' <remarks></remarks>
@@ -168,17 +168,17 @@ Public Class ControlSaAddress
             Return
         End If
         'inteface option
-        If (SaDefine.Inteface And 1) > 0 Then
+        If (SaDefine.Inteface And ClassSaDefine.InterfaceMode.GPIB) > 0 Then
             RbGpib.Enabled = True
         Else
             RbGpib.Enabled = False
         End If
-        If (SaDefine.Inteface And 2) > 0 Then
+        If (SaDefine.Inteface And ClassSaDefine.InterfaceMode.LAN) > 0 Then
             RbLan.Enabled = True
         Else
             RbLan.Enabled = False
         End If
-        If (SaDefine.Inteface And 4) > 0 Then
+        If (SaDefine.Inteface And ClassSaDefine.InterfaceMode.USB) > 0 Then
             RbUSB.Enabled = True
         Else
             RbUSB.Enabled = False

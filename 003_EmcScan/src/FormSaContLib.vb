@@ -1,9 +1,3 @@
-Imports System.Threading
-Imports EMC_Scan
-Imports VB = Microsoft.VisualBasic
-Imports System.IO
-
-
 Partial Friend Class FormSaContLib
     Inherits System.Windows.Forms.Form
 
@@ -11,7 +5,7 @@ Partial Friend Class FormSaContLib
     ''' One shared instance serves every use of this form. The selection and parameter dialogs are
     ''' followed by reads from ContSA, not from the dialogs.
     ''' </summary>
-    Public Shared ContSA As New ClassControlSA(3)
+    Public Shared ContSA As New ClassControlSA(Logging.Level.Msg)
 
     Public Sub New()
         InitializeComponent()
@@ -51,7 +45,7 @@ Partial Friend Class FormSaContLib
 
         Try
             ' These settings are made before Open.
-            ContSA.LogLevel = 3
+            ContSA.LogLevel = Logging.Level.Msg
             ContSA.LiveMode = True
             ContSA.LocalMode = ContSA.SaDef.NoControl
             Debug.WriteLine(" >> Format Clicked. ")
@@ -134,8 +128,6 @@ Partial Friend Class FormSaContLib
     End Sub
 
     Private Sub BtnGetTrace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnGetTrace.Click
-        Dim XLvl As Double() = {}
-
         Dim sData As String = ""
 
         BtnGetTrace.Enabled = False
@@ -193,7 +185,7 @@ Partial Friend Class FormSaContLib
             & "[SA選択]でSAを選択しなおす事で、定義ファイルが再読み込みされます")
     End Sub
 
-    Private Sub BtnSetTimeOut_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSetTimeOut.Click
+    Private Sub BtnSetTimeOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSetTimeOut.Click
         ' CInt rounds, so "1500.4" gives 1500.
         Try
             ContSA.TimeOut = CInt(tbTimeOut.Text)
